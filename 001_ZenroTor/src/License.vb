@@ -16,4 +16,10 @@ Public Class License
         Me.Close()
     End Sub
 
+    Private Sub License_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        ' The program ends right after this dialog; with no owner left, Mono's finalizer of the
+        ' undisposed dialog does not lay out the already disposed login window.
+        Me.Owner = Nothing
+    End Sub
+
 End Class
