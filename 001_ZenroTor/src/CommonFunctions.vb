@@ -1,7 +1,7 @@
 Imports System.Net
 Imports System.Net.Sockets
 Imports DevExpress.XtraEditors
-Imports System.Data.OleDb
+Imports OleDb
 Imports ZenroTor.Common
 Imports ZenroTor.modLicense
 

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -120,11 +120,12 @@ Public Module CommunicationFunctions
 
     Sub CleanGarbagePacket()
         Dim strSQL As String = ""
-        strSQL = "SELECT DISTINCT Comm_Send_Packet.DestIPAddress"
+        ' Deletes the packets queued for a destination that is no controller or fingerprint reader.
+        strSQL = "DELETE FROM Comm_Send_Packet WHERE DestIPAddress IN (SELECT DISTINCT Comm_Send_Packet.DestIPAddress"
         strSQL = strSQL & " FROM Comm_Send_Packet LEFT OUTER JOIN"
         strSQL = strSQL & "     System_Device_Reader_Fingerprint AS F ON Comm_Send_Packet.DestIPAddress = F.FingerprintIP LEFT OUTER JOIN"
         strSQL = strSQL & "     System_Device AS C ON Comm_Send_Packet.DestIPAddress = C.DeviceIP"
-        strSQL = strSQL & " WHERE (C.DeviceIP IS NULL) AND (F.FingerprintIP IS NULL)"
+        strSQL = strSQL & " WHERE (C.DeviceIP IS NULL) AND (F.FingerprintIP IS NULL))"
         DatabaseHelper.cmdExcuteNonQuery(strSQL)
 
         ' Queued packets without a sender or a destination are removed in two separate deletes.

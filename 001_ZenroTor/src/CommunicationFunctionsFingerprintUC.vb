@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 Public Module CommunicationFunctionsFingerprintUC
     '==============================================================================
@@ -29,11 +29,11 @@ Public Module CommunicationFunctionsFingerprintUC
 
         'Insert
         strDML = "INSERT INTO Comm_Send_Packet_Fingerprint_UC"
-        strDML = strDML & "(SenderIPAddress, DestIPAddress, SystemWorkID, DeviceID, PacketCommand)"
+        ' The table names the terminal by TerminalID; it has no SystemWorkID or DeviceID.
+        strDML = strDML & "(SenderIPAddress, DestIPAddress, TerminalID, PacketCommand)"
         strDML = strDML & " VALUES ("
         strDML = strDML & "N'0.0.0.0',"
         strDML = strDML & "N'0.0.0.0',"
-        strDML = strDML & "N'0',"
         strDML = strDML & "N'0',"
         strDML = strDML & "N'RST0')"
         DatabaseHelper.cmdExcuteNonQuery(strDML)

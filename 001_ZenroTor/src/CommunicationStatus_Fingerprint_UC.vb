@@ -8,7 +8,7 @@ Imports DevExpress.XtraGrid
 Imports DevExpress.XtraEditors.Repository
 Imports DevExpress.Utils
 
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' This window polls Comm_Send_Packet_Fingerprint_UC once a second for the rows sent from

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Windows.Forms
 Imports System.Drawing
 
@@ -190,7 +190,7 @@ Public Module DatabaseHelper
             Return Nothing
         End Try
     End Function
-    Public Sub cmdExcuteNonQuery(ByVal strSQL As String)
+    Public Function cmdExcuteNonQuery(ByVal strSQL As String) As Integer
         Try
             If gDatabaseConnection.State = ConnectionState.Closed Then
                 ConnectDatabase()
@@ -207,7 +207,7 @@ Public Module DatabaseHelper
         Try
             ' 600 seconds, ten minutes. The other helpers keep the provider default.
             commandSQL.CommandTimeout = 600
-            commandSQL.ExecuteNonQuery()
+            Return commandSQL.ExecuteNonQuery()
         Catch ex As DBConcurrencyException
             MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "VantagePoint")
         Catch ex As Exception
@@ -223,7 +223,7 @@ Public Module DatabaseHelper
                 Application.DoEvents()
             End If
         End Try
-    End Sub
+    End Function
 
     Public Sub cmdExcuteNonQueryWithoutErrorMsg(ByVal strSQL As String)
         Try

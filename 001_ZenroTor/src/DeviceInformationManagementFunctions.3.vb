@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Management
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraGrid

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 Partial Public Module DeviceInformationManagementFunctions
    Public Sub RemoveEventGlobalLinkOutput(ByVal paSystemWorkID As String, ByVal paDeviceID As String, ByVal paOutputID As String, ByVal paOutputName As String, ByVal paInputStatusType As String, ByVal paInputID As String)

@@ -56,7 +56,7 @@ Partial Public Module DeviceInformationManagementFunctions
             End Set
         End Property
 
-        Public Property EvtID() As String
+        Public Property ObjType() As String
             Get
                 Return _EvtID
             End Get
@@ -65,7 +65,7 @@ Partial Public Module DeviceInformationManagementFunctions
             End Set
         End Property
 
-        Public Property EvtNo() As String
+        Public Property SysOpt() As String
             Get
                 Return _EvtNo
             End Get
@@ -74,7 +74,7 @@ Partial Public Module DeviceInformationManagementFunctions
             End Set
         End Property
 
-        Public Property LcOupID() As String
+        Public Property SysEvt() As String
             Get
                 Return _LcOupID
             End Get
@@ -123,6 +123,73 @@ Partial Public Module DeviceInformationManagementFunctions
             End Set
         End Property
     End Class
+
+    ''' <summary>
+    ''' The default local-output timing of a new controller's events, which the insert loops of
+    ''' InsertReaderDoorInputOutputDefaultData look up (an event with no entry gets mode 3 and
+    ''' zeros). Only a granted access on a reader has a default: each EVENT_READER_*_GRNT event of a
+    ''' door's entry or exit reader switches that door's relay (DoorRelay) on, OUTPUT_OP_ON, for
+    ''' OUTPUT_DEFAULT_TIME seconds, once. Nothing else gets a default. The doors are laid out as
+    ''' the door block of that routine writes them for each device type and door control type; any
+    ''' other pair gets no entry. The input lookups there compare no event type, so they also
+    ''' match these entries for the inputs numbered like the readers.
+    ''' </summary>
+    Public Function SetSystemDeviceEventLocalOutputTimeDefault(ByVal strDeviceType As String, ByVal strDoorControlType As String) As List(Of DvcEvtLcOupTimeDef)
+        Dim lstDefault As New List(Of DvcEvtLcOupTimeDef)
+        ' One "entry reader,exit reader,DoorRelay" group per door; exit reader 0 is a single-reader
+        ' door.
+        Dim strDoors As String = ""
+
+        Select Case strDeviceType & "/" & strDoorControlType
+            Case "VC2M/0"
+                strDoors = "1,0,1 2,0,2"
+            Case "VC2M/1"
+                strDoors = "1,2,1"
+            Case "VC4/0"
+                strDoors = "1,0,1 2,0,3 3,0,5 4,0,7"
+            Case "VC4/1"
+                strDoors = "1,2,1 3,4,3"
+            Case "VC4/2"
+                strDoors = "1,0,1 2,0,3 3,4,5"
+            Case "VC8/0"
+                strDoors = "1,0,1 2,0,2 3,0,3 4,0,4 5,0,5 6,0,6 7,0,7 8,0,8"
+            Case "VC8/1"
+                strDoors = "1,0,1 2,0,2 3,0,3 4,0,4 5,0,5 6,0,6 7,8,7"
+            Case "VC8/2"
+                strDoors = "1,0,1 2,0,2 3,0,3 4,0,4 5,6,5 7,8,7"
+            Case "VC8/3"
+                strDoors = "1,0,1 2,0,2 3,4,3 5,6,5 7,8,7"
+            Case "VC8/4"
+                strDoors = "1,2,1 3,4,3 5,6,5 7,8,7"
+            Case "VC2/0"
+                strDoors = "1,0,1 2,0,3"
+            Case "VC2/1"
+                strDoors = "1,2,1"
+        End Select
+
+        For Each strDoor As String In strDoors.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim strDoorItems() As String = strDoor.Split(","c)
+            For Each strReader As String In New String() {strDoorItems(0), strDoorItems(1)}
+                If strReader = "0" Then Continue For
+                For iEvent As Integer = EVENT_READER_NORMAL_ACCESS_GRNT To EVENT_READER_GUIDE_CARD_GRNT
+                    Dim oDefault As New DvcEvtLcOupTimeDef
+                    oDefault.DvcType = strDeviceType
+                    oDefault.DrCtrlType = strDoorControlType
+                    oDefault.EvtType = CStr(EVENT_TYPE_READER)
+                    oDefault.ObjType = strReader
+                    oDefault.SysOpt = CStr(iEvent)
+                    oDefault.SysEvt = strDoorItems(2)
+                    oDefault.LcOupMode = CStr(OUTPUT_OP_ON)
+                    oDefault.LcOupOnTime = CStr(OUTPUT_DEFAULT_TIME)
+                    oDefault.LcOupOffTime = "0"
+                    oDefault.LcOupOpCount = "1"
+                    lstDefault.Add(oDefault)
+                Next
+            Next
+        Next
+
+        Return lstDefault
+    End Function
 #End Region
 
 End Module

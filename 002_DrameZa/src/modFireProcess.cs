@@ -1,5 +1,5 @@
 using System;
-using System.Data.OleDb;
+using OleDb;
 using System.Windows.Forms;
 
 using System.Net;
@@ -21,7 +21,7 @@ namespace DrameZa
             strSQL = ("SELECT * FROM " + "Fire_Alarm_Relation_Device_Log");
             strSQL = (strSQL + " WHERE Confirmed = 0" + " OR Confirmed is null");
 
-            DatabaseHelper.ConnDatabase();
+            DatabaseHelper.ConnectDatabase();
 
             rdo = DatabaseHelper.cmdExcuteReader(strSQL);
             // When nothing is pending, the reader is not closed here, only the connection by the
@@ -37,7 +37,7 @@ namespace DrameZa
                 rdo.Close();
             }
 
-            DatabaseHelper.DisconnDatabase();
+            DatabaseHelper.DisconnectDatabase();
         }
 
         /// <summary>
@@ -60,7 +60,7 @@ namespace DrameZa
             strSQL = (strSQL + " Fire_Alarm_Door_Group_List ON System_Device.SystemWorkID = Fire_Alarm_Door_Group_List.SystemWorkID AND System_Device.DeviceID = Fire_Alarm_Door_Group_List.DeviceID");
             strSQL = (strSQL + " WHERE FireAlarmCode = " + "'" + strFireAlarmCode + "'");
 
-            DatabaseHelper.ConnDatabase();
+            DatabaseHelper.ConnectDatabase();
 
             rdo = DatabaseHelper.cmdExcuteReader(strSQL);
             // When an alarm code has no linked outputs, its log rows stay unconfirmed and are
@@ -82,13 +82,13 @@ namespace DrameZa
                 // confirmed at once.
                 strSQL = (strSQL + " SET Confirmed = 1");
                 strSQL = (strSQL + " WHERE FireAlarmCode = " + "'" + strFireAlarmCode + "'");
-                DatabaseHelper.ConnDatabase();
+                DatabaseHelper.ConnectDatabase();
                 DatabaseHelper.cmdExcuteNonQuery(strSQL);
-                DatabaseHelper.DisconnDatabase();
+                DatabaseHelper.DisconnectDatabase();
             }
 
             rdo.Close();
-            DatabaseHelper.DisconnDatabase();
+            DatabaseHelper.DisconnectDatabase();
         }
 
         private static void InsertFireDoorOpenCommand(string pDEVICEIP,
@@ -112,10 +112,10 @@ namespace DrameZa
 
 
             //화재감시반 조작자의 IP로 통신모듈을 제어하도록 입력
-            CommunictionFunctions.CommunicationModuleControl(strMyIP, pDEVICEIP, "RSTART", pSYSTEMWORKID, pDEVICEID);
+            CommunicationFunctions.CommunicationModuleControl(strMyIP, pDEVICEIP, "RSTART", pSYSTEMWORKID, pDEVICEID);
             // The output is driven with value 1 and time 65535, the same values used as the upper
             // limit for timed outputs in the input-relation process.
-            CommunictionFunctions.InsertUploadDataToDevice("1",
+            CommunicationFunctions.InsertUploadDataToDevice("1",
                 pDEVICEID,
                 strMyIP,
                 pDEVICEIP,

@@ -1,5 +1,5 @@
 using System;
-using System.Data.OleDb;
+using OleDb;
 using System.Windows.Forms;
 
 using System.Net;
@@ -21,7 +21,7 @@ namespace DrameZa
             strSQL = "SELECT * FROM Input_Relation_Output_Device_Log";
             strSQL = (strSQL + " WHERE Confirmed = 0" + " OR Confirmed is null");
 
-            DatabaseHelper.ConnDatabase();
+            DatabaseHelper.ConnectDatabase();
 
             rdo = DatabaseHelper.cmdExcuteReader(strSQL);
             if (rdo.HasRows == true)
@@ -38,7 +38,7 @@ namespace DrameZa
                 rdo.Close();
             }
 
-            DatabaseHelper.DisconnDatabase();
+            DatabaseHelper.DisconnectDatabase();
         }
 
 
@@ -60,7 +60,7 @@ namespace DrameZa
             strSQL = (strSQL + " Input_Relation_Output_Group_List ON System_Device.SystemWorkID = Input_Relation_Output_Group_List.SystemWorkID AND System_Device.DeviceID = Input_Relation_Output_Group_List.DeviceID");
             strSQL = (strSQL + " WHERE InputRelationOutputGroupCode = " + "'" + strInputRelationCode + "'");
 
-            DatabaseHelper.ConnDatabase();
+            DatabaseHelper.ConnectDatabase();
 
             rdo = DatabaseHelper.cmdExcuteReader(strSQL);
             if (rdo.HasRows == true)
@@ -84,13 +84,13 @@ namespace DrameZa
                 strSQL = (strSQL + " SET Confirmed = 1");
                 // Every log row sharing this relation code is confirmed by this one update.
                 strSQL = (strSQL + " WHERE InputRelationCode = " + "'" + strInputRelationCode + "'");
-                DatabaseHelper.ConnDatabase();
+                DatabaseHelper.ConnectDatabase();
                 DatabaseHelper.cmdExcuteNonQuery(strSQL);
-                DatabaseHelper.DisconnDatabase();
+                DatabaseHelper.DisconnectDatabase();
             }
 
             rdo.Close();
-            DatabaseHelper.DisconnDatabase();
+            DatabaseHelper.DisconnectDatabase();
 
         }
 
@@ -126,12 +126,12 @@ namespace DrameZa
 
 
             //화재감시반 조작자의 IP로 통신모듈을 제어하도록 입력
-            CommunictionFunctions.CommunicationModuleControl(strMyIP, pDEVICEIP, "RSTART", pSYSTEMWORKID, pDEVICEID);
+            CommunicationFunctions.CommunicationModuleControl(strMyIP, pDEVICEIP, "RSTART", pSYSTEMWORKID, pDEVICEID);
 
             //Input Relation OutTime is defiined
             if (pInputRelationOPTime == "0")
             {
-                CommunictionFunctions.InsertUploadDataToDevice("1",
+                CommunicationFunctions.InsertUploadDataToDevice("1",
                          pDEVICEID,
                          strMyIP,
                          pDEVICEIP,
@@ -157,7 +157,7 @@ namespace DrameZa
                     pInputRelationOPTime = Convert.ToString(Convert.ToDouble(pInputRelationOPTime) * 10);
                 }
 
-                CommunictionFunctions.InsertUploadDataToDevice("1",
+                CommunicationFunctions.InsertUploadDataToDevice("1",
                       pDEVICEID,
                       strMyIP,
                       pDEVICEIP,
@@ -174,7 +174,7 @@ namespace DrameZa
             {
                 // The group's own mode, on time, off time and operation count are passed through
                 // unchanged.
-                CommunictionFunctions.InsertUploadDataToDevice("1",
+                CommunicationFunctions.InsertUploadDataToDevice("1",
                     pDEVICEID,
                     strMyIP,
                     pDEVICEIP,
@@ -189,7 +189,7 @@ namespace DrameZa
             }
             else
             {
-                CommunictionFunctions.InsertUploadDataToDevice("1",
+                CommunicationFunctions.InsertUploadDataToDevice("1",
                         pDEVICEID,
                         strMyIP,
                         pDEVICEIP,

@@ -1,0 +1,15 @@
+Public Class LogTests
+
+    <Fact>
+    Public Sub LogRowsCarryTheUsersName()
+        ' App_Connect_Log and App_Cardholder_Mngt_Log come with the upgrade.
+        TestDatabase.Open(upgrade:=True)
+
+        LogManagement.SaveConnectionLog("admin", "Connect", "Login", "from the test")
+        LogManagement.SaveUserManagementLog("admin", "P0001", "ADD", "Add", "new card holder", "from the test")
+
+        Assert.Equal("Administrator", TestDatabase.Value("SELECT ConLog_ID_Name FROM App_Connect_Log WHERE ConLog_ID = ? AND ConLog_ConType = ?", "admin", "Login"))
+        Assert.Equal("Administrator", TestDatabase.Value("SELECT Cardholder_Mngt_UserName FROM App_Cardholder_Mngt_Log WHERE Cardholder_Mngt_UserID = ? AND Cardholder_Mngt_CardholderID = ?", "admin", "P0001"))
+    End Sub
+
+End Class
