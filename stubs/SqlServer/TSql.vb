@@ -7,6 +7,8 @@
 '   column is then dropped, any other becomes UNIQUE);
 '   ALTER TABLE t ALTER COLUMN c ..., which only checks that the column exists (SQLite columns take
 '   any type);
+'   text columns (char, nchar, varchar, nvarchar, text, ntext) that a CREATE TABLE or ALTER TABLE ... ADD
+'   declares get COLLATE NOCASE, as SQL Server's usual collation compares text without regard to case;
 '   (derived table) x PIVOT (agg(v) FOR c IN ([1], [2], ...)) p, grouped by the derived table's other
 '   columns.
 ' Brackets, DROP COLUMN, single-column ADD and CREATE VIEW work in SQLite as they are.
@@ -31,7 +33,7 @@ Namespace OleDb
             text = Regex.Replace(text, "\b(NON)?CLUSTERED\b", "", Options)
             text = Regex.Replace(text, "(\]|\bn?varchar|\bvarbinary)\s*\(\s*max\s*\)", "$1", Options)
             text = Regex.Replace(text, "^\s*ALTER\s+TABLE\s+(\S+)\s+ALTER\s+COLUMN\s+(\S+).*$", "SELECT $2 FROM $1 WHERE 0", Options)
-            text = String.Concat(Regex.Split(text, "(?=\bCREATE\s+TABLE\b)", Options).Select(AddressOf Identity))
+            text = String.Concat(Regex.Split(text, "(?=\bCREATE\s+TABLE\b)", Options).Select(Function(part) Identity(NoCase(part))))
             text = Pivot(text)
 
             Return Regex.Replace(text, "\x01(\d+)\x02", Function(m) literals(CInt(m.Groups(1).Value)))
@@ -93,6 +95,12 @@ Namespace OleDb
 
         Private Function IsNamePart(ByVal c As Char) As Boolean
             Return Char.IsLetterOrDigit(c) OrElse c = "_"c OrElse c = "@"c OrElse c = "#"c OrElse c = "$"c
+        End Function
+
+        ' A CREATE TABLE or ALTER TABLE ... ADD: its text columns compare without regard to case.
+        Private Function NoCase(ByVal text As String) As String
+            If Not Regex.IsMatch(text, "^\s*(CREATE\s+TABLE|ALTER\s+TABLE\s+\S+\s+ADD)\s", Options) Then Return text
+            Return Regex.Replace(text, "((\[[^\]]+\]|\w+)\s+(\[?n?(var)?char\]?(\s*\(\s*\d+\s*\))?|\[?n?text\]?))(?=[\s,)]|$)", "$1 COLLATE NOCASE", Options)
         End Function
 
         ' One CREATE TABLE: its IDENTITY column becomes the self-numbering key.

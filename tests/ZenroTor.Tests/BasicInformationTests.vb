@@ -101,7 +101,7 @@ Public Class BasicInformationTests
                 form.btInfoDelete.PerformClick()
                 Assert.Equal("", Listed(form))
                 For Each use In Uses(i)
-                    Assert.Equal(use & "=" & If(i < 3, "", "Not assigned"), use & "=" & Used(use))
+                    Assert.Equal(use & "=" & If(i < 3, "", "Unassigned"), use & "=" & Used(use))
                 Next
             Next
             Assert.Equal(5, watcher.Messages.Count)
@@ -118,6 +118,11 @@ Public Class BasicInformationTests
             form.teInfoName.Text = "Old0"
             form.btInfoSave.PerformClick()
             Assert.Equal({"The name is already registered."}, watcher.Messages)
+            Assert.Equal("Old0", Listed(form))
+
+            form.teInfoName.Text = "OLD0"
+            form.btInfoSave.PerformClick()
+            Assert.Equal({"The name is already registered.", "The name is already registered."}, watcher.Messages)
             Assert.Equal("Old0", Listed(form))
         End Using
     End Sub
