@@ -293,14 +293,14 @@ Public Class BasicInformation
 
     Private Sub grdInfoList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grdInfoList.Click
         ' grdInfoList_Click Procedure Start
-        bInfoNew = False
 
         Try
             ' Columns 0 and 1 are the ID and the name, in the order of the SELECT in
-            ' ShowInformationList. A click that hits no row throws here and the Catch ignores it.
-            ' bInfoNew has already been set to False by then.
+            ' ShowInformationList. A click that hits no row throws here and the Catch ignores it,
+            ' so bInfoNew keeps its value.
             intGInfoID = gvInfoList.GetRowCellValue(gvInfoList.FocusedRowHandle, gvInfoList.Columns(0)).ToString()
             strGInfoName = gvInfoList.GetRowCellValue(gvInfoList.FocusedRowHandle, gvInfoList.Columns(1)).ToString()
+            bInfoNew = False
             teInfoName.Text = gvInfoList.GetRowCellValue(gvInfoList.FocusedRowHandle, gvInfoList.Columns(1)).ToString()
             teInfoName.ForeColor = Color.OrangeRed
 
@@ -573,10 +573,10 @@ Public Class BasicInformation
         Dim strInfoName As String
 
         strInfoTypeCode = cbInfoType.SelectedIndex
-        strInfoName = teInfoName.Text
+        strInfoName = strGInfoName
 
-        ' Deletion matches on the name now in the text box, not on intGInfoID. If the user edits
-        ' the box after clicking a row, the typed name is what gets deleted.
+        ' Deletion matches on the name of the row loaded by the grid click, not on the text box, so
+        ' a name typed after the click does not change what gets deleted.
         Select Case strInfoTypeCode
             Case TYPE_Company
                 strPopulate = "DELETE FROM Data_Company"

@@ -454,6 +454,7 @@ Public Module CardHolderCommonFunctions
             While tDataReader.Read
                 tCardholderCount = CInt(tDataReader("CardholderCount").ToString)
             End While
+            tDataReader.Close()
         Catch
         End Try
 

@@ -322,7 +322,7 @@ Public Module CommonFunctions
 
 
         objectReadLogin = cmdExcuteScalar("SELECT UserPassword FROM Security_User_Master WHERE UserID = N'" & Replace(paLoginID, "'", "''") & "'")
-        If objectReadLogin = Nothing Then
+        If objectReadLogin Is Nothing Then
             strPassword = ""
         Else
             If IsDBNull(objectReadLogin) Then

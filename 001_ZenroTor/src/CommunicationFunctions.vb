@@ -174,15 +174,16 @@ Public Module CommunicationFunctions
         Dim strSQL As String = ""
         Dim paLogDate, paLogTime As String
         Dim paLogEventDescription As String = ""
+        Dim dtNow As Date = Now
         strSQL = ""
         paLogDate = ""
         paLogTime = ""
         paLogEventDescription = ""
 
-        ' This stores only digits, with the time as HHmmss (2:05:09 PM becomes "140509"). That is
-        ' why these two values skip SqlText.
-        paLogDate = Format(Now, "yyyyMMdd")
-        paLogTime = Format(Now, "HHmmss")
+        ' This stores only digits of one clock reading, with the time as HHmmss (2:05:09 PM becomes
+        ' "140509"). That is why these two values skip SqlText.
+        paLogDate = Format(dtNow, "yyyyMMdd")
+        paLogTime = Format(dtNow, "HHmmss")
 
         paLogEventDescription = ""
 
@@ -223,9 +224,9 @@ Public Module CommunicationFunctions
         strSQL = strSQL & "N'" & SqlText(paLogDepartmentName) & "',"
         strSQL = strSQL & "N'" & SqlText(paLogTitleID) & "',"
         strSQL = strSQL & "N'" & SqlText(paLogTitleName) & "',"
-        ' This uses a new Now call, so it can be a second later than LogDate/LogTime when the
-        ' clock ticks between calls. The format has 14 digits, such as 140509 appended to the day.
-        strSQL = strSQL & "N'" & Format(Now, "yyyyMMdd") & Format(Now, "HHmmss") & "',"
+        ' The same clock reading as LogDate/LogTime, in 14 digits, such as 140509 appended to the
+        ' day.
+        strSQL = strSQL & "N'" & Format(dtNow, "yyyyMMdd") & Format(dtNow, "HHmmss") & "',"
         strSQL = strSQL & "N'" & SqlText(strSystemWorkID) & "')"
 
         ' The SQL is built first, but if the connection is closed neither log table is written and
@@ -274,7 +275,7 @@ Public Module CommunicationFunctions
         strSQL = strSQL & "N'" & SqlText(paLogDepartmentName) & "',"
         strSQL = strSQL & "N'" & SqlText(paLogTitleID) & "',"
         strSQL = strSQL & "N'" & SqlText(paLogTitleName) & "',"
-        strSQL = strSQL & "N'" & Format(Now, "yyyyMMdd") & Format(Now, "HHmmss") & "',"
+        strSQL = strSQL & "N'" & Format(dtNow, "yyyyMMdd") & Format(dtNow, "HHmmss") & "',"
         strSQL = strSQL & "N'" & SqlText(strSystemWorkID) & "')"
         DatabaseHelper.cmdExcuteNonQuery(strSQL)
     End Sub
@@ -333,8 +334,8 @@ Public Module CommunicationFunctions
                                               paProtocolType, _
                                               "", "", "", "", "", "SW")
             End While
+            rsData.Close()
         End If
-        rsData.Close()
     End Sub
 
     Sub KillCommModule()
@@ -350,9 +351,9 @@ Public Module CommunicationFunctions
             ' cannot be killed does not stop the loop.
             Try
                 runningProcess.Kill()
-                runningProcess.Close()
             Catch
             End Try
+            runningProcess.Close()
         Next
     End Sub
 #End Region
@@ -385,6 +386,7 @@ Public Module CommunicationFunctions
         While rsData.Read
             SetCommDeviceStatus(rsData("SystemWorkID").ToString, rsData("DeviceID").ToString, rsData("DeviceName").ToString, rsData("DeviceIP").ToString, rsData("DevicePort").ToString, rsData("DeviceType").ToString, rsData("DevicePassword").ToString)
         End While
+        rsData.Close()
     End Sub
 
     Private Sub SetCommDeviceStatus(ByVal strSystemWorkID As String, ByVal strDeviceID As String, ByVal strDeviceName As String, ByVal strDeviceIP As String, ByVal strDevicePort As String, ByVal strDeviceType As String, ByVal strDevicePassword As String)
@@ -423,7 +425,8 @@ Public Module CommunicationFunctions
         ' Arguments are positional and separated by spaces: IP, port, work ID, device ID. A value
         ' that contains a space shifts every later argument.
         p.Arguments = strDeviceIP & " " & strDevicePort & " " & strSystemWorkID & " " & strDeviceID
-        Process.Start(p)
+        Dim started As Process = Process.Start(p)
+        If started IsNot Nothing Then started.Dispose()
     End Sub
 
     Sub GetBioMetricsDeviceInformation()
@@ -494,9 +497,9 @@ Public Module CommunicationFunctions
         For Each runningProcess In processList
             Try
                 runningProcess.Kill()
-                runningProcess.Close()
             Catch
             End Try
+            runningProcess.Close()
         Next
     End Sub
 
@@ -509,7 +512,8 @@ Public Module CommunicationFunctions
         ' The order is model, device ID, IP, port. This differs from the order CallCommModule
         ' uses.
         p.Arguments = paDeviceType & " " & paDeviceID & " " & paDeviceIP & " " & paDevicePort
-        Process.Start(p)
+        Dim started As Process = Process.Start(p)
+        If started IsNot Nothing Then started.Dispose()
     End Sub
 #End Region
 

@@ -78,9 +78,8 @@ Public Module CommunicationFunctionsFingerprintUC
     Public Sub CleanGarbagePacket_FingerprintUC()
         Dim strDML As String = ""
         strDML = "DELETE FROM Comm_Send_Packet_Fingerprint_UC"
-        ' Removes packets whose DestIPAddress is among the destinations in Comm_Send_Packet_UC
-        ' that have no matching DeviceIP in System_Device.
-        strDML = strDML & " WHERE DestIPAddress IN(SELECT DISTINCT DestIPAddress FROM Comm_Send_Packet_UC LEFT OUTER JOIN System_Device AS C ON DestIPAddress = DeviceIP WHERE DeviceIP Is NULL)"
+        ' Removes packets whose DestIPAddress has no matching DeviceIP in System_Device.
+        strDML = strDML & " WHERE DestIPAddress IN(SELECT DISTINCT DestIPAddress FROM Comm_Send_Packet_Fingerprint_UC LEFT OUTER JOIN System_Device AS C ON DestIPAddress = DeviceIP WHERE DeviceIP Is NULL)"
         DatabaseHelper.cmdExcuteNonQuery(strDML)
         strDML = "DELETE FROM Comm_Send_Packet_Fingerprint_UC"
         ' NULL needs Is NULL here, because = NULL never matches a row.
@@ -101,10 +100,10 @@ Public Module CommunicationFunctionsFingerprintUC
             ' swallowed so the remaining instances are still stopped.
             Try
                 singleProcess.Kill()
-                ' Releases the handle held by this Process object.
-                singleProcess.Close()
             Catch
             End Try
+            ' Releases the handle held by this Process object.
+            singleProcess.Close()
         Next
     End Sub
     Public Sub CallCommModule_FingerprintUC()
@@ -113,6 +112,7 @@ Public Module CommunicationFunctionsFingerprintUC
         Dim CommStartInfo As New System.Diagnostics.ProcessStartInfo(Application.StartupPath + "\ZENMELINFingerprintSVR_UC.exe")
         CommStartInfo.WindowStyle = ProcessWindowStyle.Hidden
         Dim display As System.Diagnostics.Process = System.Diagnostics.Process.Start(CommStartInfo)
+        If display IsNot Nothing Then display.Dispose()
     End Sub
     '==============================================================================
     ' DeviceStatus

@@ -339,6 +339,7 @@ Public Class CommunicationStatus_Fingerprint_UC
         Do While SqlReader.Read
             intInProgress = (SqlReader("PACKETCOUNT").ToString)
         Loop
+        SqlReader.Close()
 
         If intInProgress > 0 Then
             '-- Progress가 남아 있을 때
@@ -409,9 +410,9 @@ Public Class CommunicationStatus_Fingerprint_UC
         ' Negative handles are not data rows and have no cell text to read.
         If e.RowHandle < 0 Then Return
 
-        ' Columns(10) is PacketResult, because of the SELECT order in ShowCommunicationStatus.
+        ' Columns(9) is PacketStatus, because of the SELECT order in ShowCommunicationStatus.
         ' Reordering that SELECT changes which cell is compared here.
-        strStatus = View.GetRowCellDisplayText(e.RowHandle, View.Columns(10))
+        strStatus = View.GetRowCellDisplayText(e.RowHandle, View.Columns(9))
         If strStatus = stt0101 Then
             e.Appearance.ForeColor = Color.GreenYellow
         End If
@@ -741,7 +742,7 @@ Public Class CommunicationStatus_Fingerprint_UC
             varCompare = gvCommStatus.GetRowCellValue(i, "PacketCommand")
             Select Case varCompare
                 Case "REG"
-                    strCommCommand = IDR0
+                    strCommCommand = IDR1
                 Case "UREG"
                     strCommCommand = IDD0
                 ' UREG and URGA both show the same text.
@@ -782,6 +783,7 @@ Public Class CommunicationStatus_Fingerprint_UC
         Do While SqlReader.Read
             intAllCount = (SqlReader("TOTALCOUNT").ToString)
         Loop
+        SqlReader.Close()
         ProgressBarControl.Properties.Minimum = 0
         ProgressBarControl.Properties.Maximum = intAllCount
         ProgressBarControl.Properties.ShowTitle = True
@@ -795,6 +797,7 @@ Public Class CommunicationStatus_Fingerprint_UC
         Do While SqlReader.Read
             intInProgressCount = (SqlReader("INPROGRESSCOUNT").ToString)
         Loop
+        SqlReader.Close()
 
         '-- 완료된 건수
         strQuery = "SELECT COUNT(*) AS COMPLETEDCOUNT FROM Comm_Send_Packet_Fingerprint_UC"
@@ -804,6 +807,7 @@ Public Class CommunicationStatus_Fingerprint_UC
         Do While SqlReader.Read
             intCompletedCount = (SqlReader("COMPLETEDCOUNT").ToString)
         Loop
+        SqlReader.Close()
 
         '-- 오류건수
         strQuery = "SELECT COUNT(*) AS FAILEDCOUNT FROM Comm_Send_Packet_Fingerprint_UC"
@@ -813,6 +817,7 @@ Public Class CommunicationStatus_Fingerprint_UC
         Do While SqlReader.Read
             intFailedCount = (SqlReader("FAILEDCOUNT").ToString)
         Loop
+        SqlReader.Close()
 
         '-- 종합적 Display
         teTotalCount.Text = intAllCount
@@ -877,9 +882,9 @@ Public Class CommunicationStatus_Fingerprint_UC
                 ' Index 3 is the failed filter. Changing the index raises SelectedIndexChanged,
                 ' which reloads the grid.
                 rgpReportType.SelectedIndex = 3
-                ' btViewResults_Click is a toggle. It expands the result panel and loads the grid
-                ' only when the panel is collapsed.
-                btViewResults_Click("", EventArgs.Empty)
+                ' btViewResults_Click is a toggle, so it is called only while the panel is
+                ' collapsed, to expand it and load the grid.
+                If Not m_blnShowResult Then btViewResults_Click("", EventArgs.Empty)
 
                 lkExit.Enabled = True
                 btViewResults.Enabled = True

@@ -11,7 +11,7 @@ Module CommunictionFunctions
                                         ByVal PacketData6 As String, ByVal PacketStatus As String)
 
         Dim strSql As String = ""
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
 
         strSql = "INSERT INTO Comm_Send_Packet"
         strSql = strSql & " (SenderIPAddress, DestIPAddress, SystemWorkID, DeviceID, PacketCommand, PacketData1, PacketData2, PacketData3, PacketData4, PacketData5, PacketStatus, PacketResult)"
@@ -29,14 +29,14 @@ Module CommunictionFunctions
         strSql = strSql & "N'" & SqlText(PacketStatus) & "',"
         strSql = strSql & "N'')"
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
 
     Public Sub ResetCommunication()
  
         Dim strSql As String = ""
  
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
 
         strSql = "INSERT INTO Comm_Send_Packet"
         strSql = strSql & "(SenderIPAddress, DestIPAddress, SystemWorkID, DeviceID, PacketCommand)"
@@ -48,7 +48,7 @@ Module CommunictionFunctions
         strSql = strSql & "N'RST0')"
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
 
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
     ''' <summary>
     ''' Sets CommCommand on the matching Comm_Control rows, or adds one row when none match. "ALL"
@@ -59,7 +59,7 @@ Module CommunictionFunctions
         Dim dataReader As OleDb.OleDbDataReader
         Dim rowCount As Integer = 0
         Dim strSql As String = ""
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
 
         strSql = "SELECT COUNT(*) AS RCOUNT FROM Comm_Control"
         ' WHERE 1=1 lets each optional filter be appended with AND.
@@ -103,13 +103,13 @@ Module CommunictionFunctions
 
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
 
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
 
     Public Sub CleanGarbagePacket()
         Dim strSql As String = ""
 
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
 
         strSql = "DELETE FROM Comm_Send_Packet"
         ' Removes packets whose destination IP has no matching System_Device.DeviceIP.
@@ -125,7 +125,7 @@ Module CommunictionFunctions
         strSql = "DELETE FROM Comm_Send_Packet"
         strSql = strSql & " WHERE DestIPAddress Is NULL"
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
 
     End Sub
     Public Sub InsertUserControlEvent(ByVal strSystemWorkID As String, ByVal paDeviceID As String, ByVal paLogType As String, ByVal paLogStatus As String, ByVal paLogStatusName As String, ByVal paLogRFID As String, ByVal paLogPIN As String, ByVal paLogIDType As String, ByVal paLogIDCredit As String, ByVal paLogAuthType As String, ByVal paLogDeviceID As String, ByVal paLogDeviceIP As String, ByVal paLogDeviceName As String, ByVal paLogReaderID As String, ByVal paLogReaderName As String, ByVal paLogDoorID As String, ByVal paLogDoorName As String, ByVal paLogInputMode As String, ByVal paLogInputID As String, ByVal paLogInputType As String, ByVal paLogInputName As String, ByVal paLogLocationArea As String, ByVal paLogLocationFloor As String, ByVal paLogPersonID As String, ByVal paLogPersonLastName As String, ByVal paLogPersonFirstName As String, ByVal paLogCompanyID As String, ByVal paLogCompanyName As String, ByVal paLogDepartmentID As String, ByVal paLogDepartmentName As String, ByVal paLogTitleID As String, ByVal paLogTitleName As String)
@@ -134,12 +134,13 @@ Module CommunictionFunctions
         Dim paLogDate As String = ""
         Dim paLogTime As String = ""
         Dim strPersonPicFileNames As String = ""
+        Dim dtNow As Date = Now
         strSql = ""
 
-        ' Date and time are stored as digit strings, e.g. 14:05:09 becomes "140509". They hold no
-        ' quotes, so they bypass SqlText.
-        paLogDate = Format(Now, "yyyyMMdd")
-        paLogTime = Format(Now, "HHmmss")
+        ' Date and time are stored as digit strings of one clock reading, e.g. 14:05:09 becomes
+        ' "140509". They hold no quotes, so they bypass SqlText.
+        paLogDate = Format(dtNow, "yyyyMMdd")
+        paLogTime = Format(dtNow, "HHmmss")
 
         strPersonPicFileNames = ""
         strSql = "INSERT INTO Log_Device_Normal"
@@ -180,16 +181,16 @@ Module CommunictionFunctions
         strSql = strSql & "N'" & SqlText(paLogTitleID) & "',"
         strSql = strSql & "N'" & SqlText(paLogTitleName) & "',"
         ' LastUpdateDateTime is the date and time joined as yyyyMMddHHmmss, always 14 digits.
-        strSql = strSql & "N'" & Format(Now, "yyyyMMdd") & Format(Now, "HHmmss") & "',"
+        strSql = strSql & "N'" & Format(dtNow, "yyyyMMdd") & Format(dtNow, "HHmmss") & "',"
         strSql = strSql & "N'" & SqlText(strSystemWorkID) & "')"
 
-        Call DatabaseHelper.ConnDatabaseNoMessage()
+        Call DatabaseHelper.ConnectDatabaseNoMsg()
         ' If the connection cannot be opened, the event is skipped and the caller gets no error.
-        If DatabaseHelper.gConnDatabase.State = ConnectionState.Closed Then
+        If DatabaseHelper.gDatabaseConnection.State = ConnectionState.Closed Then
             Exit Sub
         Else
             Call DatabaseHelper.cmdExcuteNonQuery(strSql)
-            Call DatabaseHelper.DisconnDatabase()
+            Call DatabaseHelper.DisconnectDatabase()
         End If
     End Sub
 
@@ -233,15 +234,15 @@ Module CommunictionFunctions
         Dim dataReader As OleDb.OleDbDataReader = Nothing
         strSql = strSql & " WHERE SenderIPAddress = N'" & SqlText(paLocalIPAddress) & "' AND PacketCommand = N'" & SqlText(paProtocolType) & "'"
         strSql = strSql & " ORDER BY SystemWorkID, DeviceID"
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
         dataReader = DatabaseHelper.cmdExcuteReader(strSql)
         If dataReader IsNot Nothing Then
             While dataReader.Read
                 Call InsertUploadDataToDevice(dataReader("SystemWorkID").ToString, dataReader("DeviceID").ToString, paLocalIPAddress, dataReader("DestIPAddress").ToString, "FLW0", paProtocolType, "", "", "", "", "", "SW")
             End While
+            dataReader.Close()
         End If
-        dataReader.Close()
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
     Public Sub KillCommModule()
         Dim proc As Process() = Process.GetProcessesByName("ZENMELINComm")
@@ -251,33 +252,34 @@ Module CommunictionFunctions
             ' lets the loop reach the remaining processes.
             Try
                 pr.Kill()
-                pr.Close()
             Catch ex As Exception
             End Try
+            pr.Close()
         Next
     End Sub
     Public Sub DeleteCommDeviceStatus()
         ' This first connect is a probe. When it fails, nothing is deleted. Otherwise control
         ' rows, device status and queued packets are cleared in that order.
-        Call DatabaseHelper.ConnDatabase()
-        If DatabaseHelper.gConnDatabase.State = ConnectionState.Closed Then
+        Call DatabaseHelper.ConnectDatabase()
+        If DatabaseHelper.gDatabaseConnection.State = ConnectionState.Closed Then
             Exit Sub
         End If
 
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
         Call DatabaseHelper.cmdExcuteNonQuery("DELETE FROM Comm_Control")
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
         Call DatabaseHelper.cmdExcuteNonQuery("DELETE FROM Comm_Device_Status")
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
         Call DatabaseHelper.cmdExcuteNonQuery("DELETE FROM Comm_Send_Packet")
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
     ''' <summary>
     ''' Registers every System_Device row in Comm_Device_Status and starts one communication process
     ''' per device, in DeviceID order.
     ''' </summary>
     Public Sub GetDeviceInformation()
-        Call DatabaseHelper.ConnDatabase()
-        If DatabaseHelper.gConnDatabase.State = ConnectionState.Closed Then
+        Call DatabaseHelper.ConnectDatabase()
+        If DatabaseHelper.gDatabaseConnection.State = ConnectionState.Closed Then
             Exit Sub
         End If
 
@@ -292,7 +294,8 @@ Module CommunictionFunctions
                                      dataReader("DeviceType").ToString, _
                                      dataReader("DevicePassword").ToString)
         End While
-        Call DatabaseHelper.DisconnDatabase()
+        dataReader.Close()
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
 
     Private Sub SetCommDeviceStatus(ByVal strSystemWorkID As String, ByVal strDeviceID As String, ByVal strDeviceName As String, ByVal strDeviceIP As String, ByVal strDevicePort As String, ByVal strDeviceType As String, ByVal strDevicePassword As String)
@@ -317,14 +320,14 @@ Module CommunictionFunctions
         strSql = strSql & "'" & Format(CDate("1900-01-01 00:00:00"), "yyyy-MM-dd HH:mm:ss") & "',"
         strSql = strSql & "'" & Format(CDate("1900-01-01 00:00:00"), "yyyy-MM-dd HH:mm:ss") & "')"
 
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
         ' When the connection cannot be opened, neither the status row nor the process is created.
-        If DatabaseHelper.gConnDatabase.State = ConnectionState.Closed Then
+        If DatabaseHelper.gDatabaseConnection.State = ConnectionState.Closed Then
             Exit Sub
         End If
 
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
 
         ' The process is started only after its status row has been written.
         Call CallCommModule(strDeviceType, strDeviceIP, strDevicePort, strSystemWorkID, strDeviceID)
@@ -335,7 +338,8 @@ Module CommunictionFunctions
         ' Arguments are space separated in the order IP, port, work ID, device ID. A value
         ' containing a space would shift every later argument.
         processInfo.Arguments = strDeviceIP & " " & strDevicePort & " " & strSystemWorkID & " " & strDeviceID
-        Process.Start(processInfo)
+        Dim started As Process = Process.Start(processInfo)
+        If started IsNot Nothing Then started.Dispose()
     End Sub
 
     ''' <summary>

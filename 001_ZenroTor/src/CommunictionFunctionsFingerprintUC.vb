@@ -11,7 +11,7 @@ Module CommunictionFunctionsFingerprintUC
                                         ByVal PacketData6 As String, ByVal PacketStatus As String)
 
         Dim strSql As String = ""
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
 
         strSql = "INSERT INTO Comm_Send_Packet_Fingerprint_UC"
         strSql = strSql & " (SenderIPAddress, DestIPAddress, TerminalID, PacketCommand, PacketData1, PacketData2, PacketData3, PacketData4, PacketData5, PacketStatus, PacketResult)"
@@ -28,33 +28,33 @@ Module CommunictionFunctionsFingerprintUC
         strSql = strSql & "N'" & SqlText(PacketStatus) & "',"
         strSql = strSql & "N'')"
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
 
     Public Sub ResetCommunication_FingerprintUC()
 
         Dim strSql As String = ""
 
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
 
         strSql = "INSERT INTO Comm_Send_Packet_Fingerprint_UC"
-        strSql = strSql & "(SenderIPAddress, DestIPAddress, SystemWorkID, DeviceID, PacketCommand)"
+        ' The table names the terminal by TerminalID; it has no SystemWorkID or DeviceID.
+        strSql = strSql & "(SenderIPAddress, DestIPAddress, TerminalID, PacketCommand)"
         strSql = strSql & " VALUES ("
         strSql = strSql & "N'0.0.0.0',"
         strSql = strSql & "N'0.0.0.0',"
         strSql = strSql & "N'0',"
-        strSql = strSql & "N'0',"
         strSql = strSql & "N'RST0')"
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
 
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
     Public Sub CommunicationModuleControl_FingerprintUC(ByVal paSenderIPAddress As String, ByVal paControlType As String)
 
         Dim dataReader As OleDb.OleDbDataReader
         Dim rowCount As Integer = 0
         Dim strSql As String = ""
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
 
         strSql = "SELECT COUNT(*) AS RCOUNT FROM Comm_Control_Fingerprint_UC"
         ' WHERE 1=1 lets the optional sender filter be appended with AND, whether or not it is
@@ -90,18 +90,17 @@ Module CommunictionFunctionsFingerprintUC
 
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
 
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
 
     Public Sub CleanGarbagePacket_FingerprintUC()
         Dim strSql As String = ""
 
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
 
         strSql = "DELETE FROM Comm_Send_Packet_Fingerprint_UC"
-        ' Removes queued packets whose destination the subquery finds with no matching
-        ' System_Device.DeviceIP.
-        strSql = strSql & " WHERE DestIPAddress IN(SELECT DISTINCT DestIPAddress FROM Comm_Send_Packet_UC LEFT OUTER JOIN System_Device AS C ON DestIPAddress = DeviceIP WHERE DeviceIP Is NULL)"
+        ' Removes queued packets whose destination has no matching System_Device.DeviceIP.
+        strSql = strSql & " WHERE DestIPAddress IN(SELECT DISTINCT DestIPAddress FROM Comm_Send_Packet_Fingerprint_UC LEFT OUTER JOIN System_Device AS C ON DestIPAddress = DeviceIP WHERE DeviceIP Is NULL)"
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
 
         strSql = "DELETE FROM Comm_Send_Packet_Fingerprint_UC"
@@ -113,7 +112,7 @@ Module CommunictionFunctionsFingerprintUC
         strSql = "DELETE FROM Comm_Send_Packet_Fingerprint_UC"
         strSql = strSql & " WHERE DestIPAddress Is NULL"
         Call DatabaseHelper.cmdExcuteNonQuery(strSql)
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
 
     End Sub
     Public Sub KillCommModule_FingerprintUC()
@@ -124,9 +123,9 @@ Module CommunictionFunctionsFingerprintUC
             ' ignored so the remaining processes are still tried.
             Try
                 pr.Kill()
-                pr.Close()
             Catch ex As Exception
             End Try
+            pr.Close()
         Next
     End Sub
 
@@ -134,22 +133,24 @@ Module CommunictionFunctionsFingerprintUC
         ' The executable must be in the application folder. It runs with a hidden window.
         Dim processInfo = New ProcessStartInfo(Application.StartupPath & "\ZENMELINFingerprintSVR_UC.exe")
         processInfo.WindowStyle = ProcessWindowStyle.Hidden
-        Process.Start(processInfo)
+        Dim started As Process = Process.Start(processInfo)
+        If started IsNot Nothing Then started.Dispose()
 
     End Sub
     Public Sub DeleteCommDeviceStatus_FingerprintUC()
         ' This first connect is a probe. When it fails, nothing is deleted.
-        Call DatabaseHelper.ConnDatabase()
-        If DatabaseHelper.gConnDatabase.State = ConnectionState.Closed Then
+        Call DatabaseHelper.ConnectDatabase()
+        If DatabaseHelper.gDatabaseConnection.State = ConnectionState.Closed Then
             Exit Sub
         End If
 
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
         Call DatabaseHelper.cmdExcuteNonQuery("DELETE FROM Comm_Control_Fingerprint_UC")
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
         Call DatabaseHelper.cmdExcuteNonQuery("DELETE FROM Comm_Device_Status_Fingerprint_UC")
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
         Call DatabaseHelper.cmdExcuteNonQuery("DELETE FROM Comm_Send_Packet_Fingerprint_UC")
+        Call DatabaseHelper.DisconnectDatabase()
     End Sub
     Public Sub GetDeviceInformation_FingerprintUC()
 
@@ -168,7 +169,7 @@ Module CommunictionFunctionsFingerprintUC
         ' Any running server is stopped first, so the start below never adds a second instance.
         Call KillCommModule_FingerprintUC()
 
-        Call DatabaseHelper.ConnDatabase()
+        Call DatabaseHelper.ConnectDatabase()
         strSql = "SELECT * FROM System_Device_Reader_Fingerprint"
         strSql = strSql & " WHERE ReaderEnable = N'1' AND FingerprintModel = N'" & SqlText(paFingerprintModelName) & "'"
         strSql = strSql & " ORDER BY FingerprintDeviceID ASC"
@@ -178,7 +179,7 @@ Module CommunictionFunctionsFingerprintUC
             isExistFingerprint = True
         End While
         dataReader.Close()
-        Call DatabaseHelper.DisconnDatabase()
+        Call DatabaseHelper.DisconnectDatabase()
 
         ' The server runs only if at least one enabled reader of the given model exists. Otherwise
         ' it stays stopped.

@@ -439,11 +439,6 @@ CREATE TABLE Log_Device_Normal (
 )
 GO
 
-CREATE TABLE Comm_Send_Packet_UC (
-    DestIPAddress nvarchar(15) NULL
-)
-GO
-
 INSERT INTO Security_User_Master (UserID, UserPassword, UserName, UserAdmin)
 VALUES (N'admin', N'admin', N'Administrator', 1)
 GO

@@ -61,13 +61,13 @@ Public Module DatabaseHelper
         End Try
     End Sub
     ''' <summary>
-    ''' Only drops the shared reference while it reports Open; the connection object itself is not
-    ''' closed here.
+    ''' Closes the shared connection while it reports Open and drops the reference.
     ''' </summary>
     Public Sub DisconnectDatabase()
         Try
             If (gDatabaseConnection Is Nothing) Then Exit Sub
             If (gDatabaseConnection.State = ConnectionState.Open) Then
+                gDatabaseConnection.Close()
                 gDatabaseConnection = Nothing
             End If
         Catch
@@ -145,7 +145,7 @@ Public Module DatabaseHelper
         End Try
     End Function
 
-    Public Function cmdExcuteReader(ByVal strSQL As String) As OleDbDataReader
+    Public Function cmdExcuteReader(ByVal strSQL As String, ByVal ParamArray values() As Object) As OleDbDataReader
         Try
             If gDatabaseConnection.State = ConnectionState.Closed Then
                 ConnectDatabase()
@@ -158,11 +158,23 @@ Public Module DatabaseHelper
 
         Dim commandSQL As OleDbCommand
 
-        ' The caller owns the returned reader; a failure returns Nothing with no message.
+        ' The caller owns the returned reader; a failure is shown as in cmdGetDataTable and returns
+        ' Nothing. Each value fills the next ? of the query; Nothing goes as empty text.
         commandSQL = New OleDbCommand(strSQL, gDatabaseConnection)
+        For Each oValue As Object In values
+            commandSQL.Parameters.AddWithValue("?", If(oValue, ""))
+        Next
         Try
             Return commandSQL.ExecuteReader()
-        Catch
+        Catch ex As Exception
+            If fMessage Is Nothing Then
+                fMessage = New UserMessageForm
+                fMessage.MemoMessage.Text = ex.Message.ToString & vbNewLine & vbNewLine & ex.ToString
+                fMessage.MemoMessage.ForeColor = Color.Red
+                fMessage.Show()
+                fMessage.Focus()
+                Application.DoEvents()
+            End If
             Return Nothing
         End Try
     End Function
@@ -190,7 +202,7 @@ Public Module DatabaseHelper
             Return Nothing
         End Try
     End Function
-    Public Function cmdExcuteNonQuery(ByVal strSQL As String) As Integer
+    Public Function cmdExcuteNonQuery(ByVal strSQL As String, ByVal ParamArray values() As Object) As Integer
         Try
             If gDatabaseConnection.State = ConnectionState.Closed Then
                 ConnectDatabase()
@@ -204,6 +216,10 @@ Public Module DatabaseHelper
         Dim commandSQL As OleDbCommand
 
         commandSQL = New OleDbCommand(strSQL, gDatabaseConnection)
+        ' Each value fills the next ? of the statement; Nothing goes as empty text.
+        For Each oValue As Object In values
+            commandSQL.Parameters.AddWithValue("?", If(oValue, ""))
+        Next
         Try
             ' 600 seconds, ten minutes. The other helpers keep the provider default.
             commandSQL.CommandTimeout = 600
@@ -222,6 +238,8 @@ Public Module DatabaseHelper
                 Threading.Thread.Sleep(1000)
                 Application.DoEvents()
             End If
+            ' Runs even when the window already exists, so it shows the latest error.
+            fMessage.MemoMessage.Text = ex.Message.ToString & vbNewLine & vbNewLine & ex.ToString & vbNewLine & "Query: " & strSQL
         End Try
     End Function
 

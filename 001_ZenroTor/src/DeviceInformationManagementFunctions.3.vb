@@ -357,8 +357,7 @@ Partial Public Module DeviceInformationManagementFunctions
         Dim mGlobalOutputCount As Integer = 0
 
         ' The output is looked up by name alone, across every work ID and device. If several rows
-        ' match, the last one read wins. If none match, the IDs stay empty and the queries below
-        ' compare against empty text.
+        ' match, the last one read wins. If none match, the IDs stay empty and no link is written.
         drTmp = cmdExcuteReader("SELECT * FROM System_Device_Output WHERE OutputName = N'" & SqlText(paOutputName) & "'")
 
         If drTmp IsNot Nothing Then
@@ -382,7 +381,7 @@ Partial Public Module DeviceInformationManagementFunctions
             mSqlstr = mSqlstr & " AND GlobalDeviceID =N'" & mGlobalDeviceID & "'"
             mSqlstr = mSqlstr & " AND GlobalOutputID =N'" & mGlobalOutputID & "'"
             Dim drTemp As OleDbDataReader = cmdExcuteReader(mSqlstr)
-            If drTemp IsNot Nothing Then
+            If drTemp IsNot Nothing AndAlso mGlobalDeviceID <> "" Then
                 While drTemp.Read
                     mGlobalOutputCount = Trim(drTemp.Item("GlobalOutputCount").ToString)
                 End While
@@ -492,7 +491,7 @@ Partial Public Module DeviceInformationManagementFunctions
             mSqlstr = mSqlstr & " AND GlobalDeviceID =N'" & mGlobalDeviceID & "'"
             mSqlstr = mSqlstr & " AND GlobalOutputID =N'" & mGlobalOutputID & "'"
             Dim drTemp As OleDbDataReader = cmdExcuteReader(mSqlstr)
-            If drTemp IsNot Nothing Then
+            If drTemp IsNot Nothing AndAlso mGlobalDeviceID <> "" Then
                 While drTemp.Read
                     mGlobalOutputCount = Trim(drTemp.Item("GlobalOutputCount").ToString)
                 End While

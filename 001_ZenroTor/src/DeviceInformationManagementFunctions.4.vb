@@ -18,7 +18,7 @@ Partial Public Module DeviceInformationManagementFunctions
 
       intRetVal = 0
 
-      daOutputReader = DatabaseHelper.cmdExcuteReader("SELECT * FROM System_Device_Output WHERE OutputName = N'" & paOutputName & "'")
+      daOutputReader = DatabaseHelper.cmdExcuteReader("SELECT * FROM System_Device_Output WHERE OutputName = ?", paOutputName)
       If Not daOutputReader Is Nothing Then
 
          While daOutputReader.Read = True
@@ -27,14 +27,14 @@ Partial Public Module DeviceInformationManagementFunctions
             strRetGlobalOutputID = CStr(CInt(Trim(daOutputReader.Item("OutputID").ToString)))
 
             strSQL = "DELETE FROM System_Device_Event_Input_Global_Link_Output_Time"
-            strSQL &= " WHERE SystemWorkID = N'" & paSystemWorkID & "'"
-            strSQL &= " AND DeviceID =N'" & paDeviceID & "'"
-            strSQL &= " AND InputStatusType =N'" & paInputStatusType & "'"
-            strSQL &= " AND InputID =N'" & paInputID & "'"
-            strSQL &= " AND GlobalDeviceID =N'" & strRetGlobalDeviceID & "'" 'Global Device ID
-            strSQL &= " AND GlobalOutputID =N'" & strRetGlobalOutputID & "'" 'Global Output ID
+            strSQL &= " WHERE SystemWorkID = ?"
+            strSQL &= " AND DeviceID =?"
+            strSQL &= " AND InputStatusType =?"
+            strSQL &= " AND InputID =?"
+            strSQL &= " AND GlobalDeviceID =?" 'Global Device ID
+            strSQL &= " AND GlobalOutputID =?" 'Global Output ID
 
-            DatabaseHelper.cmdExcuteNonQuery(strSQL)
+            DatabaseHelper.cmdExcuteNonQuery(strSQL, paSystemWorkID, paDeviceID, paInputStatusType, paInputID, strRetGlobalDeviceID, strRetGlobalOutputID)
 
          End While
 
@@ -50,42 +50,42 @@ Partial Public Module DeviceInformationManagementFunctions
       strSQL &= " (SystemWorkID, DeviceID, EventType, EventID, EventNo, LocalOutputID, LocalOutputMode, LocalOutputONTime, LocalOutputOFFTime, LocalOutputOperationCount, LastUpdateDateTime, LastUpdateLoginID, LastUpdateIP)"
       strSQL &= " VALUES("
 
-      strSQL &= "N'" & strSystemWorkID & "',"
-      strSQL &= "N'" & strDeviceID & "',"
-      strSQL &= "N'" & strEventType & "',"
-      strSQL &= "N'" & strEventID & "',"
-      strSQL &= "N'" & strEventNo & "',"
-      strSQL &= "N'" & strEventOutputID & "',"
-      strSQL &= "N'" & strOutputMode & "',"
-      strSQL &= "N'" & strOutputONTime & "',"
-      strSQL &= "N'" & strOutputOFFTime & "',"
-      strSQL &= "N'" & strOutputOPCount & "',"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
       strSQL &= "N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= "N'" & gLoginID & "',"
+      strSQL &= "?,"
       strSQL &= "N'127.0.0.1')"
 
-      DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      DatabaseHelper.cmdExcuteNonQuery(strSQL, strSystemWorkID, strDeviceID, strEventType, strEventID, strEventNo, strEventOutputID, strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount, gLoginID)
    End Sub
    Public Sub UpdateEventLocalOutput(ByVal strSystemWorkID As String, ByVal strDeviceID As String, ByVal strEventType As String, ByVal strEventID As String, ByVal strEventNo As String, ByVal strEventOutputID As String, ByVal strOutputMode As String, ByVal strOutputONTime As String, ByVal strOutputOFFTime As String, ByVal strOutputOPCount As String)
       Dim strSQL As String
 
       strSQL = "UPDATE System_Device_Event_Local_Output_Time"
-      strSQL &= " SET LocalOutputMode = N'" & strOutputMode & "',"
-      strSQL &= " LocalOutputONTime = N'" & strOutputONTime & "',"
-      strSQL &= " LocalOutputOFFTime = N'" & strOutputOFFTime & "',"
-      strSQL &= " LocalOutputOperationCount = N'" & strOutputOPCount & "',"
+      strSQL &= " SET LocalOutputMode = ?,"
+      strSQL &= " LocalOutputONTime = ?,"
+      strSQL &= " LocalOutputOFFTime = ?,"
+      strSQL &= " LocalOutputOperationCount = ?,"
       strSQL &= " LastUpdateDateTime = N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= " LastUpdateLoginID = N'" & gLoginID & "',"
+      strSQL &= " LastUpdateLoginID = ?,"
       strSQL &= " LastUpdateIP = N'192.0.0.1'"
 
-      strSQL &= " WHERE SystemWorkID = N'" & strSystemWorkID & "'"
-      strSQL &= " AND DeviceID =N'" & strDeviceID & "'"
-      strSQL &= " AND EventType =N'" & strEventType & "'"
-      strSQL &= " AND EventID =N'" & strEventID & "'"
-      strSQL &= " AND EventNo =N'" & strEventNo & "'"
-      strSQL &= " AND LocalOutputID =N'" & strEventOutputID & "'"
+      strSQL &= " WHERE SystemWorkID = ?"
+      strSQL &= " AND DeviceID =?"
+      strSQL &= " AND EventType =?"
+      strSQL &= " AND EventID =?"
+      strSQL &= " AND EventNo =?"
+      strSQL &= " AND LocalOutputID =?"
 
-      DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      DatabaseHelper.cmdExcuteNonQuery(strSQL, strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount, gLoginID, strSystemWorkID, strDeviceID, strEventType, strEventID, strEventNo, strEventOutputID)
    End Sub
 
    Public Sub InsertEventLocalMainOutputTime(ByVal paSystemWorkID As String, ByVal paDeviceID As String, ByVal paEventBD As String, ByVal paEventBDType As String, ByVal paEventBDIndex As String, ByVal paEventType As String, ByVal paEventPT As String, ByVal paEventPTNum As String, ByVal paEventNum As String, ByVal paEventOutputID As String, ByVal paOutputMode As String, ByVal paOutputONTime As String, ByVal paOutputOFFTime As String, ByVal paOutputOPCount As String)
@@ -95,49 +95,49 @@ Partial Public Module DeviceInformationManagementFunctions
       strSQL &= " (SystemWorkID, DeviceID, EventBD, EventBDType, EventBDIndex, EventType, EventPT, EventPTNum, EventNum, LocalOutputID, LocalOutputMode, LocalOutputONTime, LocalOutputOFFTime, LocalOutputOperationCount, LastUpdateDateTime, LastUpdateLoginID, LastUpdateIP)"
       strSQL &= " VALUES("
 
-      strSQL &= "N'" & paSystemWorkID & "',"
-      strSQL &= "N'" & paDeviceID & "',"
-      strSQL &= "N'" & paEventBD & "',"
-      strSQL &= "N'" & paEventBDType & "',"
-      strSQL &= "N'" & paEventBDIndex & "',"
-      strSQL &= "N'" & paEventType & "',"
-      strSQL &= "N'" & paEventPT & "',"
-      strSQL &= "N'" & paEventPTNum & "',"
-      strSQL &= "N'" & paEventNum & "',"
-      strSQL &= "N'" & paEventOutputID & "',"
-      strSQL &= "N'" & paOutputMode & "',"
-      strSQL &= "N'" & paOutputONTime & "',"
-      strSQL &= "N'" & paOutputOFFTime & "',"
-      strSQL &= "N'" & paOutputOPCount & "',"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
       strSQL &= "N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= "N'" & gLoginID & "',"
+      strSQL &= "?,"
       strSQL &= "N'127.0.0.1')"
 
-      Call DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      Call DatabaseHelper.cmdExcuteNonQuery(strSQL, paSystemWorkID, paDeviceID, paEventBD, paEventBDType, paEventBDIndex, paEventType, paEventPT, paEventPTNum, paEventNum, paEventOutputID, paOutputMode, paOutputONTime, paOutputOFFTime, paOutputOPCount, gLoginID)
    End Sub
    Public Sub UpdateEventLocalMainOutputTime(ByVal paSystemWorkID As String, ByVal paDeviceID As String, ByVal paEventBD As String, ByVal paEventBDType As String, ByVal paEventBDIndex As String, ByVal paEventType As String, ByVal paEventPT As String, ByVal paEventPTNum As String, ByVal paEventNum As String, ByVal paEventOutputID As String, ByVal paOutputMode As String, ByVal paOutputONTime As String, ByVal paOutputOFFTime As String, ByVal paOutputOPCount As String)
       Dim strSQL As String
 
       strSQL = "UPDATE System_Device_Event_Output_Local_Main_Output_Time"
-      strSQL &= " SET LocalOutputMode = N'" & paOutputMode & "',"
-      strSQL &= " LocalOutputONTime = N'" & paOutputONTime & "',"
-      strSQL &= " LocalOutputOFFTime = N'" & paOutputOFFTime & "',"
-      strSQL &= " LocalOutputOperationCount = N'" & paOutputOPCount & "',"
+      strSQL &= " SET LocalOutputMode = ?,"
+      strSQL &= " LocalOutputONTime = ?,"
+      strSQL &= " LocalOutputOFFTime = ?,"
+      strSQL &= " LocalOutputOperationCount = ?,"
       strSQL &= " LastUpdateDateTime = N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= " LastUpdateLoginID = N'" & gLoginID & "',"
+      strSQL &= " LastUpdateLoginID = ?,"
       strSQL &= " LastUpdateIP = N'192.0.0.1'"
-      strSQL &= " WHERE SystemWorkID = N'" & paSystemWorkID & "'"
-      strSQL &= " AND DeviceID =N'" & paDeviceID & "'"
-      strSQL &= " AND EventBD =N'" & paEventBD & "'"
-      strSQL &= " AND EventBDType =N'" & paEventBDType & "'"
-      strSQL &= " AND EventBDIndex =N'" & paEventBDIndex & "'"
-      strSQL &= " AND EventType =N'" & paEventType & "'"
-      strSQL &= " AND EventPT =N'" & paEventPT & "'"
-      strSQL &= " AND EventPTNum =N'" & paEventPTNum & "'"
-      strSQL &= " AND EventNum =N'" & paEventNum & "'"
-      strSQL &= " AND LocalOutputID =N'" & paEventOutputID & "'"
+      strSQL &= " WHERE SystemWorkID = ?"
+      strSQL &= " AND DeviceID =?"
+      strSQL &= " AND EventBD =?"
+      strSQL &= " AND EventBDType =?"
+      strSQL &= " AND EventBDIndex =?"
+      strSQL &= " AND EventType =?"
+      strSQL &= " AND EventPT =?"
+      strSQL &= " AND EventPTNum =?"
+      strSQL &= " AND EventNum =?"
+      strSQL &= " AND LocalOutputID =?"
 
-      Call DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      Call DatabaseHelper.cmdExcuteNonQuery(strSQL, paOutputMode, paOutputONTime, paOutputOFFTime, paOutputOPCount, gLoginID, paSystemWorkID, paDeviceID, paEventBD, paEventBDType, paEventBDIndex, paEventType, paEventPT, paEventPTNum, paEventNum, paEventOutputID)
    End Sub
    Public Sub InsertEventLocalExpOutputTime(ByVal paSystemWorkID As String, ByVal paDeviceID As String, ByVal paEventBD As String, ByVal paEventBDType As String, ByVal paEventBDIndex As String, ByVal paEventType As String, ByVal paEventPT As String, ByVal paEventPTNum As String, ByVal paEventNum As String, ByVal paEventExpIndex As String, ByVal paEventOutputID As String, ByVal paOutputMode As String, ByVal paOutputONTime As String, ByVal paOutputOFFTime As String, ByVal paOutputOPCount As String)
       Dim strSQL As String
@@ -146,51 +146,51 @@ Partial Public Module DeviceInformationManagementFunctions
       strSQL &= " (SystemWorkID, DeviceID, EventBD, EventBDType, EventBDIndex, EventType, EventPT, EventPTNum, EventNum, ExpBDIndex, ExpBDOutputID, ExpBDOutputMode, ExpBDOutputONTime, ExpBDOutputOFFTime, ExpBDOutputOperationCount, LastUpdateDateTime, LastUpdateLoginID, LastUpdateIP)"
       strSQL &= " VALUES("
 
-      strSQL &= "N'" & paSystemWorkID & "',"
-      strSQL &= "N'" & paDeviceID & "',"
-      strSQL &= "N'" & paEventBD & "',"
-      strSQL &= "N'" & paEventBDType & "',"
-      strSQL &= "N'" & paEventBDIndex & "',"
-      strSQL &= "N'" & paEventType & "',"
-      strSQL &= "N'" & paEventPT & "',"
-      strSQL &= "N'" & paEventPTNum & "',"
-      strSQL &= "N'" & paEventNum & "',"
-      strSQL &= "N'" & paEventExpIndex & "',"
-      strSQL &= "N'" & paEventOutputID & "',"
-      strSQL &= "N'" & paOutputMode & "',"
-      strSQL &= "N'" & paOutputONTime & "',"
-      strSQL &= "N'" & paOutputOFFTime & "',"
-      strSQL &= "N'" & paOutputOPCount & "',"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
       strSQL &= "N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= "N'" & gLoginID & "',"
+      strSQL &= "?,"
       strSQL &= "N'127.0.0.1')"
 
-      Call DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      Call DatabaseHelper.cmdExcuteNonQuery(strSQL, paSystemWorkID, paDeviceID, paEventBD, paEventBDType, paEventBDIndex, paEventType, paEventPT, paEventPTNum, paEventNum, paEventExpIndex, paEventOutputID, paOutputMode, paOutputONTime, paOutputOFFTime, paOutputOPCount, gLoginID)
    End Sub
    Public Sub UpdateEventLocalExpOutputTime(ByVal paSystemWorkID As String, ByVal paDeviceID As String, ByVal paEventBD As String, ByVal paEventBDType As String, ByVal paEventBDIndex As String, ByVal paEventType As String, ByVal paEventPT As String, ByVal paEventPTNum As String, ByVal paEventNum As String, ByVal paEventExpIndex As String, ByVal paEventOutputID As String, ByVal paOutputMode As String, ByVal paOutputONTime As String, ByVal paOutputOFFTime As String, ByVal paOutputOPCount As String)
       Dim strSQL As String
 
       strSQL = "UPDATE System_Device_Event_Output_Local_Exp_Output_Time"
-      strSQL &= " SET ExpBDOutputMode = N'" & paOutputMode & "',"
-      strSQL &= " ExpBDOutputONTime = N'" & paOutputONTime & "',"
-      strSQL &= " ExpBDOutputOFFTime = N'" & paOutputOFFTime & "',"
-      strSQL &= " ExpBDOutputOperationCount = N'" & paOutputOPCount & "',"
+      strSQL &= " SET ExpBDOutputMode = ?,"
+      strSQL &= " ExpBDOutputONTime = ?,"
+      strSQL &= " ExpBDOutputOFFTime = ?,"
+      strSQL &= " ExpBDOutputOperationCount = ?,"
       strSQL &= " LastUpdateDateTime = N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= " LastUpdateLoginID = N'" & gLoginID & "',"
+      strSQL &= " LastUpdateLoginID = ?,"
       strSQL &= " LastUpdateIP = N'192.0.0.1'"
-      strSQL &= " WHERE SystemWorkID = N'" & paSystemWorkID & "'"
-      strSQL &= " AND DeviceID =N'" & paDeviceID & "'"
-      strSQL &= " AND EventBD =N'" & paEventBD & "'"
-      strSQL &= " AND EventBDType =N'" & paEventBDType & "'"
-      strSQL &= " AND EventBDIndex =N'" & paEventBDIndex & "'"
-      strSQL &= " AND EventType =N'" & paEventType & "'"
-      strSQL &= " AND EventPT =N'" & paEventPT & "'"
-      strSQL &= " AND EventPTNum =N'" & paEventPTNum & "'"
-      strSQL &= " AND EventNum =N'" & paEventNum & "'"
-      strSQL &= " AND ExpBDIndex =N'" & paEventExpIndex & "'"
-      strSQL &= " AND ExpBDOutputID =N'" & paEventOutputID & "'"
+      strSQL &= " WHERE SystemWorkID = ?"
+      strSQL &= " AND DeviceID =?"
+      strSQL &= " AND EventBD =?"
+      strSQL &= " AND EventBDType =?"
+      strSQL &= " AND EventBDIndex =?"
+      strSQL &= " AND EventType =?"
+      strSQL &= " AND EventPT =?"
+      strSQL &= " AND EventPTNum =?"
+      strSQL &= " AND EventNum =?"
+      strSQL &= " AND ExpBDIndex =?"
+      strSQL &= " AND ExpBDOutputID =?"
 
-      Call DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      Call DatabaseHelper.cmdExcuteNonQuery(strSQL, paOutputMode, paOutputONTime, paOutputOFFTime, paOutputOPCount, gLoginID, paSystemWorkID, paDeviceID, paEventBD, paEventBDType, paEventBDIndex, paEventType, paEventPT, paEventPTNum, paEventNum, paEventExpIndex, paEventOutputID)
    End Sub
 
    Public Sub InsertEventGlobalOutput(ByVal strSystemWorkID As String, ByVal strDeviceID As String, ByVal strEventType As String, ByVal strEventID As String, ByVal strEventNo As String, ByVal strGlobalDeviceID As String, ByVal strGlobalOutputID As String, ByVal strGlobalOutputMode As String, ByVal strGlobalOutputONTime As String, ByVal strGlobalOutputOFFTime As String, ByVal strGlobalOutputOPCount As String)
@@ -200,45 +200,45 @@ Partial Public Module DeviceInformationManagementFunctions
       strSQL &= " (SystemWorkID, DeviceID, EventType, EventID, EventNo, GlobalDeviceID, GlobalOutputID, GlobalOutputMode, GlobalOutputONTime, GlobalOutputOFFTime, GlobalOutputOperationCount, LastUpdateDateTime, LastUpdateLoginID, LastUpdateIP)"
       strSQL &= " VALUES("
 
-      strSQL &= "N'" & strSystemWorkID & "',"
-      strSQL &= "N'" & strDeviceID & "',"
-      strSQL &= "N'" & strEventType & "',"
-      strSQL &= "N'" & strEventID & "',"
-      strSQL &= "N'" & strEventNo & "',"
-      strSQL &= "N'" & strGlobalDeviceID & "',"
-      strSQL &= "N'" & strGlobalOutputID & "',"
-      strSQL &= "N'" & strGlobalOutputMode & "',"
-      strSQL &= "N'" & strGlobalOutputONTime & "',"
-      strSQL &= "N'" & strGlobalOutputOFFTime & "',"
-      strSQL &= "N'" & strGlobalOutputOPCount & "',"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
       strSQL &= "N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= "N'" & gLoginID & "',"
+      strSQL &= "?,"
       strSQL &= "N'127.0.0.1')"
 
-      DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      DatabaseHelper.cmdExcuteNonQuery(strSQL, strSystemWorkID, strDeviceID, strEventType, strEventID, strEventNo, strGlobalDeviceID, strGlobalOutputID, strGlobalOutputMode, strGlobalOutputONTime, strGlobalOutputOFFTime, strGlobalOutputOPCount, gLoginID)
    End Sub
    Public Sub UpdateEventGlobalOutput(ByVal strSystemWorkID As String, ByVal strDeviceID As String, ByVal strEventType As String, ByVal strEventID As String, ByVal strEventNo As String, ByVal strGlobalDeviceID As String, ByVal strGlobalOutputID As String, ByVal strGlobalOutputMode As String, ByVal strGlobalOutputONTime As String, ByVal strGlobalOutputOFFTime As String, ByVal strGlobalOutputOPCount As String)
       Dim strSQL As String
 
       strSQL = "UPDATE System_Device_Event_Global_Output_Time"
-      strSQL &= " SET GlobalOutputMode  = N'" & strGlobalOutputMode & "',"
-      strSQL &= " GlobalOutputONTime = N'" & strGlobalOutputONTime & "',"
-      strSQL &= " GlobalOutputOFFTime = N'" & strGlobalOutputOFFTime & "',"
-      strSQL &= " GlobalOutputOperationCount = N'" & strGlobalOutputOPCount & "',"
+      strSQL &= " SET GlobalOutputMode  = ?,"
+      strSQL &= " GlobalOutputONTime = ?,"
+      strSQL &= " GlobalOutputOFFTime = ?,"
+      strSQL &= " GlobalOutputOperationCount = ?,"
       strSQL &= " LastUpdateDateTime = N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= " LastUpdateLoginID = N'" & gLoginID & "',"
+      strSQL &= " LastUpdateLoginID = ?,"
       strSQL &= " LastUpdateIP = N'192.0.0.1'"
 
-      strSQL &= " WHERE SystemWorkID = N'" & strSystemWorkID & "'"
-      strSQL &= " AND DeviceID =N'" & strDeviceID & "'"
-      strSQL &= " AND EventType =N'" & strEventType & "'"
-      strSQL &= " AND EventID =N'" & strEventID & "'"
-      strSQL &= " AND EventNo =N'" & strEventNo & "'"
+      strSQL &= " WHERE SystemWorkID = ?"
+      strSQL &= " AND DeviceID =?"
+      strSQL &= " AND EventType =?"
+      strSQL &= " AND EventID =?"
+      strSQL &= " AND EventNo =?"
 
-      strSQL &= " AND GlobalDeviceID =N'" & strGlobalDeviceID & "'"
-      strSQL &= " AND GlobalOutputID =N'" & strGlobalOutputID & "'"
+      strSQL &= " AND GlobalDeviceID =?"
+      strSQL &= " AND GlobalOutputID =?"
 
-      DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      DatabaseHelper.cmdExcuteNonQuery(strSQL, strGlobalOutputMode, strGlobalOutputONTime, strGlobalOutputOFFTime, strGlobalOutputOPCount, gLoginID, strSystemWorkID, strDeviceID, strEventType, strEventID, strEventNo, strGlobalDeviceID, strGlobalOutputID)
    End Sub
 
    Public Sub InsertEventLocalLinkOutput(ByVal strSystemWorkID As String, ByVal strDeviceID As String, ByVal strInputStatusType As String, ByVal strInputID As String, ByVal strEventOutputID As String, ByVal strOutputMode As String, ByVal strOutputONTime As String, ByVal strOutputOFFTime As String, ByVal strOutputOPCount As String)
@@ -248,41 +248,41 @@ Partial Public Module DeviceInformationManagementFunctions
       strSQL &= " (SystemWorkID, DeviceID, InputStatusType, InputID, LocalOutputID, LocalOutputMode, LocalOutputONTime, LocalOutputOFFTime, LocalOutputOperationCount, LastUpdateDateTime, LastUpdateLoginID, LastUpdateIP)"
       strSQL &= " VALUES("
 
-      strSQL &= "N'" & strSystemWorkID & "',"
-      strSQL &= "N'" & strDeviceID & "',"
-      strSQL &= "N'" & strInputStatusType & "',"
-      strSQL &= "N'" & strInputID & "',"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
 
-      strSQL &= "N'" & strEventOutputID & "',"
-      strSQL &= "N'" & strOutputMode & "',"
-      strSQL &= "N'" & strOutputONTime & "',"
-      strSQL &= "N'" & strOutputOFFTime & "',"
-      strSQL &= "N'" & strOutputOPCount & "',"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
       strSQL &= "N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= "N'" & gLoginID & "',"
+      strSQL &= "?,"
       strSQL &= "N'127.0.0.1')"
 
-      DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      DatabaseHelper.cmdExcuteNonQuery(strSQL, strSystemWorkID, strDeviceID, strInputStatusType, strInputID, strEventOutputID, strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount, gLoginID)
    End Sub
    Public Sub UpdateEventLocalLinkOutput(ByVal strSystemWorkID As String, ByVal strDeviceID As String, ByVal strInputStatusType As String, ByVal strInputID As String, ByVal strEventOutputID As String, ByVal strOutputMode As String, ByVal strOutputONTime As String, ByVal strOutputOFFTime As String, ByVal strOutputOPCount As String)
       Dim strSQL As String
 
       strSQL = "UPDATE System_Device_Event_Input_Local_Link_Output_Time"
-      strSQL &= " SET LocalOutputMode = N'" & strOutputMode & "',"
-      strSQL &= " LocalOutputONTime = N'" & strOutputONTime & "',"
-      strSQL &= " LocalOutputOFFTime = N'" & strOutputOFFTime & "',"
-      strSQL &= " LocalOutputOperationCount = N'" & strOutputOPCount & "',"
+      strSQL &= " SET LocalOutputMode = ?,"
+      strSQL &= " LocalOutputONTime = ?,"
+      strSQL &= " LocalOutputOFFTime = ?,"
+      strSQL &= " LocalOutputOperationCount = ?,"
       strSQL &= " LastUpdateDateTime = N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= " LastUpdateLoginID = N'" & gLoginID & "',"
+      strSQL &= " LastUpdateLoginID = ?,"
       strSQL &= " LastUpdateIP = N'192.0.0.1'"
 
-      strSQL &= " WHERE SystemWorkID = N'" & strSystemWorkID & "'"
-      strSQL &= " AND DeviceID =N'" & strDeviceID & "'"
-      strSQL &= " AND InputStatusType =N'" & strInputStatusType & "'"
-      strSQL &= " AND InputID =N'" & strInputID & "'"
-      strSQL &= " AND LocalOutputID =N'" & strEventOutputID & "'"
+      strSQL &= " WHERE SystemWorkID = ?"
+      strSQL &= " AND DeviceID =?"
+      strSQL &= " AND InputStatusType =?"
+      strSQL &= " AND InputID =?"
+      strSQL &= " AND LocalOutputID =?"
 
-      DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      DatabaseHelper.cmdExcuteNonQuery(strSQL, strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount, gLoginID, strSystemWorkID, strDeviceID, strInputStatusType, strInputID, strEventOutputID)
    End Sub
    Public Sub InsertEventGlobalLinkOutput(ByVal strSystemWorkID As String, ByVal strDeviceID As String, ByVal strInputStatusType As String, ByVal strInputID As String, ByVal strGlobalDeviceID As String, ByVal strGlobalOutputID As String, ByVal strGlobalOutputMode As String, ByVal strGlobalOutputONTime As String, ByVal strGlobalOutputOFFTime As String, ByVal strGlobalOutputOPCount As String)
       Dim strSQL As String
@@ -291,43 +291,43 @@ Partial Public Module DeviceInformationManagementFunctions
       strSQL &= " (SystemWorkID, DeviceID, InputStatusType, InputID, GlobalDeviceID, GlobalOutputID, GlobalOutputMode, GlobalOutputOnTime, GlobalOutputOFFTime, GlobalOutputOperationCount, LastUpdateDateTime, LastUpdateLoginID, LastUpdateIP)"
       strSQL &= " VALUES("
 
-      strSQL &= "N'" & strSystemWorkID & "',"
-      strSQL &= "N'" & strDeviceID & "',"
-      strSQL &= "N'" & strInputStatusType & "',"
-      strSQL &= "N'" & strInputID & "',"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
 
-      strSQL &= "N'" & strGlobalDeviceID & "',"
-      strSQL &= "N'" & strGlobalOutputID & "',"
-      strSQL &= "N'" & strGlobalOutputMode & "',"
-      strSQL &= "N'" & strGlobalOutputONTime & "',"
-      strSQL &= "N'" & strGlobalOutputOFFTime & "',"
-      strSQL &= "N'" & strGlobalOutputOPCount & "',"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
+      strSQL &= "?,"
       strSQL &= "N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= "N'" & gLoginID & "',"
+      strSQL &= "?,"
       strSQL &= "N'127.0.0.1')"
 
-      DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      DatabaseHelper.cmdExcuteNonQuery(strSQL, strSystemWorkID, strDeviceID, strInputStatusType, strInputID, strGlobalDeviceID, strGlobalOutputID, strGlobalOutputMode, strGlobalOutputONTime, strGlobalOutputOFFTime, strGlobalOutputOPCount, gLoginID)
    End Sub
    Public Sub UpdateEventGlobalLinkOutput(ByVal strSystemWorkID As String, ByVal strDeviceID As String, ByVal strInputStatusType As String, ByVal strInputID As String, ByVal strGlobalDeviceID As String, ByVal strGlobalOutputID As String, ByVal strGlobalOutputMode As String, ByVal strGlobalOutputONTime As String, ByVal strGlobalOutputOFFTime As String, ByVal strGlobalOutputOPCount As String)
       Dim strSQL As String
 
       strSQL = "UPDATE System_Device_Event_Input_Global_Link_Output_Time"
-      strSQL &= " SET GlobalOutputMode  = N'" & strGlobalOutputMode & "',"
-      strSQL &= " GlobalOutputOnTime = N'" & strGlobalOutputONTime & "',"
-      strSQL &= " GlobalOutputOFFTime = N'" & strGlobalOutputOFFTime & "',"
-      strSQL &= " GlobalOutputOperationCount = N'" & strGlobalOutputOPCount & "',"
+      strSQL &= " SET GlobalOutputMode  = ?,"
+      strSQL &= " GlobalOutputOnTime = ?,"
+      strSQL &= " GlobalOutputOFFTime = ?,"
+      strSQL &= " GlobalOutputOperationCount = ?,"
       strSQL &= " LastUpdateDateTime = N'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',"
-      strSQL &= " LastUpdateLoginID = N'" & gLoginID & "',"
+      strSQL &= " LastUpdateLoginID = ?,"
       strSQL &= " LastUpdateIP = N'192.0.0.1'"
 
-      strSQL &= " WHERE SystemWorkID = N'" & strSystemWorkID & "'"
-      strSQL &= " AND DeviceID =N'" & strDeviceID & "'"
-      strSQL &= " AND InputStatusType =N'" & strInputStatusType & "'"
-      strSQL &= " AND InputID =N'" & strInputID & "'"
+      strSQL &= " WHERE SystemWorkID = ?"
+      strSQL &= " AND DeviceID =?"
+      strSQL &= " AND InputStatusType =?"
+      strSQL &= " AND InputID =?"
 
-      strSQL &= " AND GlobalDeviceID =N'" & strGlobalDeviceID & "'"
-      strSQL &= " AND GlobalOutputID =N'" & strGlobalOutputID & "'"
+      strSQL &= " AND GlobalDeviceID =?"
+      strSQL &= " AND GlobalOutputID =?"
 
-      DatabaseHelper.cmdExcuteNonQuery(strSQL)
+      DatabaseHelper.cmdExcuteNonQuery(strSQL, strGlobalOutputMode, strGlobalOutputONTime, strGlobalOutputOFFTime, strGlobalOutputOPCount, gLoginID, strSystemWorkID, strDeviceID, strInputStatusType, strInputID, strGlobalDeviceID, strGlobalOutputID)
    End Sub
 End Module

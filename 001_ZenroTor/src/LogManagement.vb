@@ -56,7 +56,7 @@ Public Module LogManagement
         strSQL = strSQL & "N'" & Replace(paOperationType, "'", "''") & "',"
         ' Only the exact value "Login" stores the localized login text. Any other value, including
         ' an empty one, is logged as a logout.
-        strSQL = strSQL & "N'" & IIf(paConType = "Login", strConLoginText, strConLogoutText) & "'" & ","
+        strSQL = strSQL & "N'" & Replace(IIf(paConType = "Login", strConLoginText, strConLogoutText), "'", "''") & "'" & ","
 
 
 

@@ -1564,7 +1564,7 @@ Module ManageUpgradedDatabase
                 Catch
                 End Try
 
-                ' Widens FingerprintDeviceID to 20 characters. The 21000 block later sets it to 9.
+                ' Widens FingerprintDeviceID to 20 characters. The 20300 block later sets it to 9.
                 ' SQL Server rejects that narrowing while any stored value is longer than 9
                 ' characters, and the column then stays at 20.
                 strQuery = "ALTER TABLE System_Device_Reader_Fingerprint ALTER COLUMN FingerprintDeviceID nvarchar(20)"
@@ -1945,7 +1945,7 @@ Module ManageUpgradedDatabase
                 Catch
                 End Try
 
-                ' IDAccessRightID4 through IDAccessRightID10 are added again in the 21000 block,
+                ' IDAccessRightID4 through IDAccessRightID10 are added again in the 20300 block,
                 ' so databases that skip this block still get them. Where the columns already
                 ' exist, those later adds fail and are ignored.
                 strQuery = "ALTER TABLE Data_Person_Cardholder ADD IDAccessRightID4 nvarchar(3)"
@@ -2021,11 +2021,9 @@ Module ManageUpgradedDatabase
                 End Try
             End If
 
-            ' The version written at the end of this method is "20300", which compares below
-            ' "21000", so this block runs again on every later call. Every step here must stay
-            ' repeatable. Creates and adds fail on objects that already exist and are ignored, but
-            ' the UPDATE and the column changes below take effect again each time.
-            If strAppVer < "21000" Then
+            ' The version written at the end of this method is "20300", so this block runs once:
+            ' later calls read "20300" and skip it.
+            If strAppVer < "20300" Then
 
                 strQuery = "ALTER TABLE Comm_Send_Packet ALTER COLUMN PacketCommand nvarchar(10)"
                 Try
@@ -2200,8 +2198,7 @@ Module ManageUpgradedDatabase
                 End Try
 
                 ' Narrowing fails while any row holds more than 9 characters. The failure is
-                ' ignored and the column keeps its current width. Because this block reruns, the
-                ' change is retried on every call.
+                ' ignored and the column keeps its current width.
                 strQuery = "ALTER TABLE System_Device_Reader_Fingerprint ALTER COLUMN FingerprintDeviceID nvarchar(9)"
                 Try
                     oCmd = New OleDb.OleDbCommand(strQuery, DatabaseHelper.gDatabaseConnection)
@@ -2421,8 +2418,7 @@ Module ManageUpgradedDatabase
             strQuery = strQuery & "(APP_TITLE,AP_VERSION)"
             strQuery = strQuery & " VALUES"
             ' The next start compares this value against the thresholds. "20300" is at or above
-            ' "11400" and "11500", so those blocks are skipped, but it is below "21000", so that
-            ' block runs.
+            ' all of them, so every block is skipped.
             strQuery = strQuery & "(N'VantagePoint', N'20300')"
             Try
                 oCmd = New OleDb.OleDbCommand(strQuery, DatabaseHelper.gDatabaseConnection)

@@ -72,6 +72,15 @@ Public Class BasicInformationTests
                 Assert.Equal("New" & i & ",Old" & i, Listed(form))
                 Assert.Equal(1L, CLng(TestDatabase.Value("SELECT COUNT(*) FROM " & Types(i, 0) & " WHERE " & Types(i, 1) & " = ?", "New" & i)))
             Next
+
+            ' After a row was clicked: New, a name, then a click where no row is; Save still adds.
+            ClickRow(form, "Old4")
+            form.btInfoNew.PerformClick()
+            form.teInfoName.Text = "Fresh"
+            form.gvInfoList.FocusedRowHandle = -1
+            ClickRow(form, "")
+            form.btInfoSave.PerformClick()
+            Assert.Equal("Fresh,New4,Old4", Listed(form))
         End Using
     End Sub
 

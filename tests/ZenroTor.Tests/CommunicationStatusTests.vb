@@ -65,7 +65,7 @@ Public Class CommunicationStatusTests
             Assert.Equal(3, form.rgpReportType.SelectedIndex)
             Dim grid = form.gvCommStatus
             Assert.Equal(2, grid.RowCount)
-            Assert.Equal({"Person ID not registered", "Upload error", "Error 0001"}, {grid.GetRowCellValue(0, "PacketCommand"), grid.GetRowCellValue(0, "PacketStatus"), grid.GetRowCellValue(0, "PacketResult")})
+            Assert.Equal({"Registered", "Upload error", "Error 0001"}, {grid.GetRowCellValue(0, "PacketCommand"), grid.GetRowCellValue(0, "PacketStatus"), grid.GetRowCellValue(0, "PacketResult")})
             Assert.Equal({"Deleted", "No response"}, {grid.GetRowCellValue(1, "PacketCommand"), grid.GetRowCellValue(1, "PacketResult")})
             form.rgpReportType.SelectedIndex = 0
             Assert.Equal(3, grid.RowCount)

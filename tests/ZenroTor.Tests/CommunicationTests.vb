@@ -124,13 +124,11 @@ Public Class CommunicationTests
         CommunicationFunctionsFingerprintUC.CommunicationModuleControl_FingerprintUC("ALL", "CEND")
         Assert.Equal(2L, Count("Comm_Control_Fingerprint_UC", "CommCommand = 'CEND'"))
 
-        ' Packets for a destination of Comm_Send_Packet_UC that is no controller are removed.
+        ' Packets for a destination that is no controller (10.0.9.9, and 0.0.0.0 of the reset) are removed.
         CommunicationFunctionsFingerprintUC.InsertUploadDataToDevice_FingerprintUC("1", Host, "10.0.9.9", "REG", "P1", "", "", "", "", "", "SW")
-        TestDatabase.Execute("INSERT INTO Comm_Send_Packet_UC (DestIPAddress) VALUES ('10.0.9.9')")
-        TestDatabase.Execute("INSERT INTO Comm_Send_Packet_UC (DestIPAddress) VALUES ('10.0.0.2')")
         CommunicationFunctionsFingerprintUC.CleanGarbagePacket_FingerprintUC()
-        Assert.Equal(0L, Count("Comm_Send_Packet_Fingerprint_UC", "DestIPAddress = '10.0.9.9'"))
-        Assert.Equal(2L, Count("Comm_Send_Packet_Fingerprint_UC"))
+        Assert.Equal(1L, Count("Comm_Send_Packet_Fingerprint_UC"))
+        Assert.Equal(1L, Count("Comm_Send_Packet_Fingerprint_UC", "DestIPAddress = '10.0.0.2'"))
 
         CommunicationFunctionsFingerprintUC.DeleteCommDeviceStatus_FingerprintUC()
         Assert.Equal(0L, Count("Comm_Control_Fingerprint_UC") + Count("Comm_Send_Packet_Fingerprint_UC"))

@@ -18,6 +18,11 @@ Public Class DatabaseTests
         ' The version written at the end.
         Assert.Equal(1L, TestDatabase.Value("SELECT COUNT(*) FROM App_Info"))
         Assert.Equal("20300", TestDatabase.Value("SELECT AP_VERSION FROM App_Info"))
+
+        ' The next upgrade runs no block again: the default time schedule keeps its times.
+        TestDatabase.Execute("INSERT INTO System_Timeschedule_Default (TimescheduleTime1S) VALUES ('0800')")
+        ManageUpgradedDatabase.UpgradeDatabase()
+        Assert.Equal("0800", TestDatabase.Value("SELECT TimescheduleTime1S FROM System_Timeschedule_Default"))
     End Sub
 
     <Fact>
@@ -28,6 +33,12 @@ Public Class DatabaseTests
             Assert.True(DatabaseHelper.fMessage.Visible)
             Assert.Contains("no such table: No_Such_Table", DatabaseHelper.fMessage.MemoMessage.Text)
             Assert.Contains("Query: DELETE FROM No_Such_Table", DatabaseHelper.fMessage.MemoMessage.Text)
+            DatabaseHelper.fMessage.Close()
+            DatabaseHelper.fMessage = Nothing
+
+            ' A query that fails returns no reader and shows its error too.
+            Assert.Null(DatabaseHelper.cmdExcuteReader("SELECT * FROM No_Such_View"))
+            Assert.Contains("no such table: No_Such_View", DatabaseHelper.fMessage.MemoMessage.Text)
         Finally
             DatabaseHelper.fMessage.Close()
             DatabaseHelper.fMessage = Nothing

@@ -83,11 +83,20 @@ Public Class DeviceTests
         Assert.Equal(1L, Count(Links))
         DeviceInformationManagementFunctions.RemoveEventGlobalLinkOutput("1", "2", "", "Lift_Output.02", "0", "4")
         Assert.Equal(0L, Count(Links))
+
+        ' An output name with an apostrophe.
+        TestDatabase.Execute("INSERT INTO System_Device_Output (SystemWorkID, DeviceID, OutputID, OutputName) VALUES ('1', '4', '1', 'Lobby''s lift')")
+        DeviceInformationManagementFunctions.ApplyEventGlobalLinkOutput("1", "2", "", "Lobby's lift", "0", "4", "1", "30", "0", "1")
+        Assert.Equal(1L, Count(Links, "GlobalDeviceID = '4'"))
+        DeviceInformationManagementFunctions.RemoveEventGlobalLinkOutput("1", "2", "", "Lobby's lift", "0", "4")
+        Assert.Equal(0L, Count(Links))
     End Sub
 
     <Fact>
     Public Sub EventOutputTimesAreInsertedThenUpdated()
         TestDatabase.Open(upgrade:=True)
+        ' A login ID with an apostrophe goes into every row.
+        Common.gLoginID = "O'Neil"
 
         DeviceInformationManagementFunctions.InsertEventLocalOutput("1", "2", "0", "1", "0", "1", "1", "3", "0", "1")
         DeviceInformationManagementFunctions.UpdateEventLocalOutput("1", "2", "0", "1", "0", "1", "2", "5", "1", "4")
