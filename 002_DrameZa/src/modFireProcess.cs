@@ -24,8 +24,6 @@ namespace DrameZa
             DatabaseHelper.ConnectDatabase();
 
             rdo = DatabaseHelper.cmdExcuteReader(strSQL);
-            // When nothing is pending, the reader is not closed here, only the connection by the
-            // call after this block.
             if (rdo.HasRows == true)
             {
                 while (rdo.Read())
@@ -34,8 +32,8 @@ namespace DrameZa
                     // outer reader must still be open while that runs.
                     CheckFireDoorGroup(rdo["FireAlarmCode"].ToString());
                 }
-                rdo.Close();
             }
+            rdo.Close();
 
             DatabaseHelper.DisconnectDatabase();
         }

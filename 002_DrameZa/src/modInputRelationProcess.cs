@@ -35,8 +35,8 @@ namespace DrameZa
                         rdo["InputRelationCode"].ToString(),
                         rdo["InputRelationOPTime"].ToString());
                 }
-                rdo.Close();
             }
+            rdo.Close();
 
             DatabaseHelper.DisconnectDatabase();
         }
