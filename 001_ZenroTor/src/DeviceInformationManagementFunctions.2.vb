@@ -217,12 +217,12 @@ Partial Public Module DeviceInformationManagementFunctions
             ' Options 0 to 7 inclusive give 8 × giTotalSenseCount rows, e.g. 64 for VC8.
             For iOptionIndex As Integer = 0 To iLastOption
                 For iEventIndex As Integer = 1 To giTotalSenseCount
-                    Dim strSysOpt As String = iOptionIndex.ToString
-                    Dim strSysEvt As String = iEventIndex.ToString
+                    Dim strEvtNo As String = iOptionIndex.ToString
+                    Dim strLcOupID As String = iEventIndex.ToString
                     ' This lookup compares DvcType with strDoorControlType and does not compare
-                    ' ObjType. The later lookups compare DvcType with strDeviceType and also match
-                    ' ObjType.
-                    Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDoorControlType AndAlso item.SysOpt = strSysOpt AndAlso item.SysEvt = strSysEvt)
+                    ' EvtID. The later lookups compare DvcType with strDeviceType and also match
+                    ' EvtID.
+                    Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDoorControlType AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                     If lstFound.Count > 0 Then
                         rlsmode = lstFound(0).LcOupMode
                         rlshot = lstFound(0).LcOupOnTime
@@ -450,12 +450,12 @@ Partial Public Module DeviceInformationManagementFunctions
                 ' × giTotalSenseCount rows per reader, e.g. 8 readers × 45 × 8 = 2880 for VC8.
                 For iOptionIndex As Integer = 0 To iLastOption
                     For iEventIndex As Integer = 1 To giTotalSenseCount
-                        Dim strObjType As String = iReaderIndexOP.ToString
-                        Dim strSysOpt As String = iOptionIndex.ToString
-                        Dim strSysEvt As String = iEventIndex.ToString
-                        ' ObjType is the reader number, so defaults can differ from reader to
+                        Dim strEvtID As String = iReaderIndexOP.ToString
+                        Dim strEvtNo As String = iOptionIndex.ToString
+                        Dim strLcOupID As String = iEventIndex.ToString
+                        ' EvtID is the reader number, so defaults can differ from reader to
                         ' reader.
-                        Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.ObjType = strObjType AndAlso item.SysOpt = strSysOpt AndAlso item.SysEvt = strSysEvt)
+                        Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.EvtID = strEvtID AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                         If lstFound.Count > 0 Then
                             rlsmode = lstFound(0).LcOupMode
                             rlshot = lstFound(0).LcOupOnTime
@@ -478,10 +478,10 @@ Partial Public Module DeviceInformationManagementFunctions
 
                 For iOptionIndex As Integer = iLastOption To iLastOption + 1
                     For iEventIndex As Integer = 1 To giTotalSenseCount
-                        Dim strObjType As String = iReaderIndexOP.ToString
-                        Dim strSysOpt As String = iOptionIndex.ToString
-                        Dim strSysEvt As String = iEventIndex.ToString
-                        Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.ObjType = strObjType AndAlso item.SysOpt = strSysOpt AndAlso item.SysEvt = strSysEvt)
+                        Dim strEvtID As String = iReaderIndexOP.ToString
+                        Dim strEvtNo As String = iOptionIndex.ToString
+                        Dim strLcOupID As String = iEventIndex.ToString
+                        Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.EvtID = strEvtID AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                         If lstFound.Count > 0 Then
                             rlsmode = lstFound(0).LcOupMode
                             rlshot = lstFound(0).LcOupOnTime
@@ -1134,7 +1134,7 @@ Partial Public Module DeviceInformationManagementFunctions
             For iInputIndexOP = 1 To giTotalInputCount
 
                 ' Uses the same ID rule as the input rows, so VC2M timings attach to input IDs 9
-                ' and 10, not 3 and 4. The ObjType compared in the lookup is this ID as well.
+                ' and 10, not 3 and 4. The EvtID compared in the lookup is this ID as well.
                 If strDeviceType = "VC2M" Then
                     If iInputIndexOP <= 2 Then
                         strInputID = CStr(iInputIndexOP)
@@ -1149,10 +1149,10 @@ Partial Public Module DeviceInformationManagementFunctions
                 ' 1024.
                 For iOptionIndex As Integer = 0 To iLastOption
                     For iEventIndex As Integer = 1 To giTotalSenseCount
-                        Dim strObjType As String = strInputID.ToString
-                        Dim strSysOpt As String = iOptionIndex.ToString
-                        Dim strSysEvt As String = iEventIndex.ToString
-                        Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.ObjType = strObjType AndAlso item.SysOpt = strSysOpt AndAlso item.SysEvt = strSysEvt)
+                        Dim strEvtID As String = strInputID
+                        Dim strEvtNo As String = iOptionIndex.ToString
+                        Dim strLcOupID As String = iEventIndex.ToString
+                        Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.EvtID = strEvtID AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                         If lstFound.Count > 0 Then
                             rlsmode = lstFound(0).LcOupMode
                             rlshot = lstFound(0).LcOupOnTime
@@ -1259,10 +1259,10 @@ Partial Public Module DeviceInformationManagementFunctions
 
                 For iOptionIndex As Integer = 0 To iLastOption
                     For iEventIndex As Integer = 1 To giTotalSenseCount
-                        Dim strObjType As String = iInputIndexOP.ToString
-                        Dim strSysOpt As String = iOptionIndex.ToString
-                        Dim strSysEvt As String = iEventIndex.ToString
-                        Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.ObjType = strObjType AndAlso item.SysOpt = strSysOpt AndAlso item.SysEvt = strSysEvt)
+                        Dim strEvtID As String = iInputIndexOP.ToString
+                        Dim strEvtNo As String = iOptionIndex.ToString
+                        Dim strLcOupID As String = iEventIndex.ToString
+                        Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.EvtID = strEvtID AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                         If lstFound.Count > 0 Then
                             rlsmode = lstFound(0).LcOupMode
                             rlshot = lstFound(0).LcOupOnTime

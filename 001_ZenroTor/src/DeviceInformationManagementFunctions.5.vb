@@ -56,7 +56,7 @@ Partial Public Module DeviceInformationManagementFunctions
             End Set
         End Property
 
-        Public Property ObjType() As String
+        Public Property EvtID() As String
             Get
                 Return _EvtID
             End Get
@@ -65,7 +65,7 @@ Partial Public Module DeviceInformationManagementFunctions
             End Set
         End Property
 
-        Public Property SysOpt() As String
+        Public Property EvtNo() As String
             Get
                 Return _EvtNo
             End Get
@@ -74,7 +74,7 @@ Partial Public Module DeviceInformationManagementFunctions
             End Set
         End Property
 
-        Public Property SysEvt() As String
+        Public Property LcOupID() As String
             Get
                 Return _LcOupID
             End Get
@@ -176,9 +176,9 @@ Partial Public Module DeviceInformationManagementFunctions
                     oDefault.DvcType = strDeviceType
                     oDefault.DrCtrlType = strDoorControlType
                     oDefault.EvtType = CStr(EVENT_TYPE_READER)
-                    oDefault.ObjType = strReader
-                    oDefault.SysOpt = CStr(iEvent)
-                    oDefault.SysEvt = strDoorItems(2)
+                    oDefault.EvtID = strReader
+                    oDefault.EvtNo = CStr(iEvent)
+                    oDefault.LcOupID = strDoorItems(2)
                     oDefault.LcOupMode = CStr(OUTPUT_OP_ON)
                     oDefault.LcOupOnTime = CStr(OUTPUT_DEFAULT_TIME)
                     oDefault.LcOupOffTime = "0"
