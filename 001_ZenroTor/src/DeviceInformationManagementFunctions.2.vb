@@ -24,28 +24,28 @@ Partial Public Module DeviceInformationManagementFunctions
 
         Dim giTotalDoorCount As Integer
         Dim giTotalAlarmCount As Integer
-        Dim giTotalOutputCount As Integer
+        Dim giTotalSystemInputCount As Integer
         Dim giTotalInputCount As Integer
-        Dim giTotalSenseCount As Integer
+        Dim giTotalOutputCount As Integer
         Dim giTotalReaderCount As Integer
         Dim iIndex As Integer
-        Dim iEREIndex As Integer
+        Dim iDoorContactIndex As Integer
         Dim iDoorIndexOP As Integer
-        Dim iIFIndex As Integer
+        Dim iDoorExitIndex As Integer
         Dim iInputIndexOP As Integer
-        Dim iLastOption As Integer
+        Dim iLastEventNo As Integer
         Dim iOutputIndexOP As Integer
         Dim iReaderIndexOP As Integer
-        Dim iReaderGroup As Integer
+        Dim iDoorRelayIndex As Integer
         Dim strInputDoor As String
         Dim strInputEnable As String
         Dim strInputID As String
-        Dim strInputTimeschedule As String
+        Dim strInputType As String
         Dim strInputDesc As String
-        Dim rlsmode As String
-        Dim rlscold As String
-        Dim rlshot As String
-        Dim rlsopcnt As String
+        Dim strOutputMode As String
+        Dim strOutputOFFTime As String
+        Dim strOutputONTime As String
+        Dim strOutputOPCount As String
         Dim strSQL As String = ""
         ' Single quotes are doubled because these values are pasted inside N'...' literals.
         ' strDeviceType and strDoorControlType are only compared, never pasted into SQL.
@@ -69,24 +69,24 @@ Partial Public Module DeviceInformationManagementFunctions
                     giTotalReaderCount = 2
                     giTotalDoorCount = 2
                     giTotalInputCount = 4
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 2
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 2
                     giTotalAlarmCount = 10
                 ElseIf strDoorControlType = "1" Then
                     '2 Door 2 Reader
                     giTotalReaderCount = 2
                     giTotalDoorCount = 1
                     giTotalInputCount = 4
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 2
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 2
                     giTotalAlarmCount = 10
                 Else
                     '2 Door 2 Reader
                     giTotalReaderCount = 2
                     giTotalDoorCount = 1
                     giTotalInputCount = 4
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 2
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 2
                     giTotalAlarmCount = 10
                 End If
 
@@ -98,32 +98,32 @@ Partial Public Module DeviceInformationManagementFunctions
                     giTotalReaderCount = 4
                     giTotalDoorCount = 4
                     giTotalInputCount = 8
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 ElseIf strDoorControlType = "2" Then
                     '2 Door 4 Reader
                     giTotalReaderCount = 4
                     giTotalDoorCount = 3
                     giTotalInputCount = 8
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 ElseIf strDoorControlType = "1" Then
                     '4 Door 4 Reader
                     giTotalReaderCount = 4
                     giTotalDoorCount = 2
                     giTotalInputCount = 8
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 Else
                     '4 Door 4 Reader
                     giTotalReaderCount = 4
                     giTotalDoorCount = 2
                     giTotalInputCount = 8
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 End If
 
@@ -136,48 +136,48 @@ Partial Public Module DeviceInformationManagementFunctions
                     giTotalReaderCount = 8
                     giTotalDoorCount = 8
                     giTotalInputCount = 16
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 ElseIf strDoorControlType = "1" Then
                     '2 Door 8 Reader
                     giTotalReaderCount = 8
                     giTotalDoorCount = 7
                     giTotalInputCount = 16
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 ElseIf strDoorControlType = "2" Then
                     '3 Door 8 Reader
                     giTotalReaderCount = 8
                     giTotalDoorCount = 6
                     giTotalInputCount = 16
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 ElseIf strDoorControlType = "3" Then
                     '4 Door 8 Reader
                     giTotalReaderCount = 8
                     giTotalDoorCount = 5
                     giTotalInputCount = 16
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 ElseIf strDoorControlType = "4" Then
                     '8 Door 8 Reader
                     giTotalReaderCount = 8
                     giTotalDoorCount = 4
                     giTotalInputCount = 16
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 Else
                     '8 Door 8 Reader Setting
                     giTotalReaderCount = 8
                     giTotalDoorCount = 4
                     giTotalInputCount = 16
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 End If
 
@@ -189,16 +189,16 @@ Partial Public Module DeviceInformationManagementFunctions
                     giTotalReaderCount = 2
                     giTotalDoorCount = 2
                     giTotalInputCount = 8
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 ElseIf strDoorControlType = "1" Then
                     '2 Door 2 Reader
                     giTotalReaderCount = 2
                     giTotalDoorCount = 1
                     giTotalInputCount = 8
-                    giTotalOutputCount = 4
-                    giTotalSenseCount = 8
+                    giTotalSystemInputCount = 4
+                    giTotalOutputCount = 8
                     giTotalAlarmCount = 10
                 End If
         End Select
@@ -213,37 +213,37 @@ Partial Public Module DeviceInformationManagementFunctions
         ' Each phase opens its own wait dialog, captioned with the device and table name. Using
         ' closes it when the phase ends, even if an insert throws.
         Using waitDialog As New DevExpress.Utils.WaitDialogForm(strDeviceName & "-System_Device_Event_Local_Output_Time", msg0201, New Size(1200, 80))
-            iLastOption = 7
-            ' Options 0 to 7 inclusive give 8 × giTotalSenseCount rows, e.g. 64 for VC8.
-            For iOptionIndex As Integer = 0 To iLastOption
-                For iEventIndex As Integer = 1 To giTotalSenseCount
-                    Dim strEvtNo As String = iOptionIndex.ToString
-                    Dim strLcOupID As String = iEventIndex.ToString
+            iLastEventNo = 7
+            ' Event numbers 0 to 7 inclusive give 8 × giTotalOutputCount rows, e.g. 64 for VC8.
+            For iEventNo As Integer = 0 To iLastEventNo
+                For iLocalOutputID As Integer = 1 To giTotalOutputCount
+                    Dim strEvtNo As String = iEventNo.ToString
+                    Dim strLcOupID As String = iLocalOutputID.ToString
                     ' This lookup compares DvcType with strDoorControlType and does not compare
                     ' EvtID. The later lookups compare DvcType with strDeviceType and also match
                     ' EvtID.
                     Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDoorControlType AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                     If lstFound.Count > 0 Then
-                        rlsmode = lstFound(0).LcOupMode
-                        rlshot = lstFound(0).LcOupOnTime
-                        rlscold = lstFound(0).LcOupOffTime
-                        rlsopcnt = lstFound(0).LcOupOpCount
+                        strOutputMode = lstFound(0).LcOupMode
+                        strOutputONTime = lstFound(0).LcOupOnTime
+                        strOutputOFFTime = lstFound(0).LcOupOffTime
+                        strOutputOPCount = lstFound(0).LcOupOpCount
                     Else
-                        ' With no matching default, rlsmode is "3" and the three remaining values
-                        ' are "0". Every lookup below repeats this fallback.
-                        rlsmode = CStr(3)
-                        rlshot = "0"
-                        rlscold = "0"
-                        rlsopcnt = "0"
+                        ' With no matching default, strOutputMode is "3" and the three remaining
+                        ' values are "0". Every lookup below repeats this fallback.
+                        strOutputMode = CStr(3)
+                        strOutputONTime = "0"
+                        strOutputOFFTime = "0"
+                        strOutputOPCount = "0"
                     End If
 
-                    ' Object type "3" with object "1" marks this device-level set; readers use
-                    ' "0", physical inputs "1" and system inputs "2". After the event index come
-                    ' rlsmode, rlshot, rlscold and rlsopcnt, taken from LcOupMode, LcOupOnTime,
-                    ' LcOupOffTime and LcOupOpCount in that order.
+                    ' Event type "3" with event ID "1" marks this device-level set; readers use
+                    ' "0", physical inputs "1" and system inputs "2". After the local output ID
+                    ' come strOutputMode, strOutputONTime, strOutputOFFTime and strOutputOPCount,
+                    ' taken from LcOupMode, LcOupOnTime, LcOupOffTime and LcOupOpCount.
                     Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(3), _
-                                                "1", CStr(iOptionIndex), _
-                                                CStr(iEventIndex), rlsmode, rlshot, rlscold, rlsopcnt)
+                                                "1", CStr(iEventNo), _
+                                                CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                 Next
             Next
 
@@ -442,61 +442,61 @@ Partial Public Module DeviceInformationManagementFunctions
             ' iReaderIndexOP is borrowed as the loop counter here. The door block resets it before
             ' using it as a reader number.
             For iReaderIndexOP = 1 To giTotalReaderCount
-                ' Set inside the reader loop because the second option range below moves it to 48.
+                ' Set inside the reader loop because the second range below moves it to 48.
                 ' Without this reset, the next reader would start its first range at 48.
-                iLastOption = 42
+                iLastEventNo = 42
 
-                ' Covers options 0 to 42, then 48 and 49; options 43 to 47 get no rows. That is 45
-                ' × giTotalSenseCount rows per reader, e.g. 8 readers × 45 × 8 = 2880 for VC8.
-                For iOptionIndex As Integer = 0 To iLastOption
-                    For iEventIndex As Integer = 1 To giTotalSenseCount
+                ' Covers event numbers 0 to 42, then 48 and 49; 43 to 47 get no rows. That is 45
+                ' × giTotalOutputCount rows per reader, e.g. 8 readers × 45 × 8 = 2880 for VC8.
+                For iEventNo As Integer = 0 To iLastEventNo
+                    For iLocalOutputID As Integer = 1 To giTotalOutputCount
                         Dim strEvtID As String = iReaderIndexOP.ToString
-                        Dim strEvtNo As String = iOptionIndex.ToString
-                        Dim strLcOupID As String = iEventIndex.ToString
+                        Dim strEvtNo As String = iEventNo.ToString
+                        Dim strLcOupID As String = iLocalOutputID.ToString
                         ' EvtID is the reader number, so defaults can differ from reader to
                         ' reader.
                         Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.EvtID = strEvtID AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                         If lstFound.Count > 0 Then
-                            rlsmode = lstFound(0).LcOupMode
-                            rlshot = lstFound(0).LcOupOnTime
-                            rlscold = lstFound(0).LcOupOffTime
-                            rlsopcnt = lstFound(0).LcOupOpCount
+                            strOutputMode = lstFound(0).LcOupMode
+                            strOutputONTime = lstFound(0).LcOupOnTime
+                            strOutputOFFTime = lstFound(0).LcOupOffTime
+                            strOutputOPCount = lstFound(0).LcOupOpCount
                         Else
-                            rlsmode = CStr(3)
-                            rlshot = "0"
-                            rlscold = "0"
-                            rlsopcnt = "0"
+                            strOutputMode = CStr(3)
+                            strOutputONTime = "0"
+                            strOutputOFFTime = "0"
+                            strOutputOPCount = "0"
                         End If
 
                         Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(0), _
-                                                    CStr(iReaderIndexOP), CStr(iOptionIndex), _
-                                                    CStr(iEventIndex), rlsmode, rlshot, rlscold, rlsopcnt)
+                                                    CStr(iReaderIndexOP), CStr(iEventNo), _
+                                                    CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                     Next
                 Next
 
-                iLastOption = 48
+                iLastEventNo = 48
 
-                For iOptionIndex As Integer = iLastOption To iLastOption + 1
-                    For iEventIndex As Integer = 1 To giTotalSenseCount
+                For iEventNo As Integer = iLastEventNo To iLastEventNo + 1
+                    For iLocalOutputID As Integer = 1 To giTotalOutputCount
                         Dim strEvtID As String = iReaderIndexOP.ToString
-                        Dim strEvtNo As String = iOptionIndex.ToString
-                        Dim strLcOupID As String = iEventIndex.ToString
+                        Dim strEvtNo As String = iEventNo.ToString
+                        Dim strLcOupID As String = iLocalOutputID.ToString
                         Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.EvtID = strEvtID AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                         If lstFound.Count > 0 Then
-                            rlsmode = lstFound(0).LcOupMode
-                            rlshot = lstFound(0).LcOupOnTime
-                            rlscold = lstFound(0).LcOupOffTime
-                            rlsopcnt = lstFound(0).LcOupOpCount
+                            strOutputMode = lstFound(0).LcOupMode
+                            strOutputONTime = lstFound(0).LcOupOnTime
+                            strOutputOFFTime = lstFound(0).LcOupOffTime
+                            strOutputOPCount = lstFound(0).LcOupOpCount
                         Else
-                            rlsmode = CStr(3)
-                            rlshot = "0"
-                            rlscold = "0"
-                            rlsopcnt = "0"
+                            strOutputMode = CStr(3)
+                            strOutputONTime = "0"
+                            strOutputOFFTime = "0"
+                            strOutputOPCount = "0"
                         End If
 
                         Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(0), _
-                                                    CStr(iReaderIndexOP), CStr(iOptionIndex), _
-                                                    CStr(iEventIndex), rlsmode, rlshot, rlscold, rlsopcnt)
+                                                    CStr(iReaderIndexOP), CStr(iEventNo), _
+                                                    CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                     Next
                 Next
 
@@ -510,19 +510,19 @@ Partial Public Module DeviceInformationManagementFunctions
 
             ' VC4 and VC2 interleave their inputs: exit inputs start at 1 and contacts at 2, both
             ' stepping by 2 (exits 1,3,5,7; contacts 2,4,6,8). VC2M and VC8 number contacts from 1
-            ' and exit inputs from 9. iReaderGroup is the value written as DoorRelay.
+            ' and exit inputs from 9.
             If strDeviceType = "VC4" Or strDeviceType = "VC2" Then
                 iReaderIndexOP = 1
                 iDoorIndexOP = 1
-                iIFIndex = 1
-                iEREIndex = 2
-                iReaderGroup = 1
+                iDoorExitIndex = 1
+                iDoorContactIndex = 2
+                iDoorRelayIndex = 1
             Else
                 iReaderIndexOP = 1
                 iDoorIndexOP = 1
-                iIFIndex = 9
-                iEREIndex = 1
-                iReaderGroup = 1
+                iDoorExitIndex = 9
+                iDoorContactIndex = 1
+                iDoorRelayIndex = 1
             End If
 
             ' Each row writes DoorEntryReader, DoorExitReader, DoorExit, DoorContact and DoorRelay
@@ -553,29 +553,29 @@ Partial Public Module DeviceInformationManagementFunctions
                         '1 Door 2 Reader
                         strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                         strSQL = strSQL & "N'',"
-                        strSQL = strSQL & "N'" & iIFIndex & "',"
-                        strSQL = strSQL & "N'" & iEREIndex & "',"
-                        strSQL = strSQL & "N'" & iReaderGroup & "',"
+                        strSQL = strSQL & "N'" & iDoorExitIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                         iReaderIndexOP = iReaderIndexOP + 1
                         iDoorIndexOP = iDoorIndexOP + 1
-                        iIFIndex = iIFIndex + 1
-                        iEREIndex = iEREIndex + 1
-                        iReaderGroup = iReaderGroup + 1
+                        iDoorExitIndex = iDoorExitIndex + 1
+                        iDoorContactIndex = iDoorContactIndex + 1
+                        iDoorRelayIndex = iDoorRelayIndex + 1
 
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 2 Reader
                         strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                         strSQL = strSQL & "N'" & iReaderIndexOP + 1 & "',"
                         strSQL = strSQL & "N'',"
-                        strSQL = strSQL & "N'" & iEREIndex & "',"
-                        strSQL = strSQL & "N'" & iReaderGroup & "',"
+                        strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                         iReaderIndexOP = iReaderIndexOP + 2
                         iDoorIndexOP = iDoorIndexOP + 1
-                        iIFIndex = iIFIndex + 1
-                        iEREIndex = iEREIndex + 1
-                        iReaderGroup = iReaderGroup + 2
+                        iDoorExitIndex = iDoorExitIndex + 1
+                        iDoorContactIndex = iDoorContactIndex + 1
+                        iDoorRelayIndex = iDoorRelayIndex + 2
 
                     End If
 
@@ -586,29 +586,29 @@ Partial Public Module DeviceInformationManagementFunctions
                         '1 Door 4 Reader  
                         strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                         strSQL = strSQL & "N'',"
-                        strSQL = strSQL & "N'" & iIFIndex & "',"
-                        strSQL = strSQL & "N'" & iEREIndex & "',"
-                        strSQL = strSQL & "N'" & iReaderGroup & "',"
+                        strSQL = strSQL & "N'" & iDoorExitIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                         iReaderIndexOP = iReaderIndexOP + 1
                         iDoorIndexOP = iDoorIndexOP + 1
-                        iIFIndex = iIFIndex + 2
-                        iEREIndex = iEREIndex + 2
-                        iReaderGroup = iReaderGroup + 2
+                        iDoorExitIndex = iDoorExitIndex + 2
+                        iDoorContactIndex = iDoorContactIndex + 2
+                        iDoorRelayIndex = iDoorRelayIndex + 2
 
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 4 Reader                 
                         strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                         strSQL = strSQL & "N'" & iReaderIndexOP + 1 & "',"
                         strSQL = strSQL & "N'',"
-                        strSQL = strSQL & "N'" & iEREIndex & "',"
-                        strSQL = strSQL & "N'" & iReaderGroup & "',"
+                        strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                         iReaderIndexOP = iReaderIndexOP + 2
                         iDoorIndexOP = iDoorIndexOP + 1
-                        iIFIndex = iIFIndex + 2
-                        iEREIndex = iEREIndex + 2
-                        iReaderGroup = iReaderGroup + 2
+                        iDoorExitIndex = iDoorExitIndex + 2
+                        iDoorContactIndex = iDoorContactIndex + 2
+                        iDoorRelayIndex = iDoorRelayIndex + 2
 
                     ElseIf strDoorControlType = "2" Then
                         '4 Door 4 Reader
@@ -616,26 +616,26 @@ Partial Public Module DeviceInformationManagementFunctions
                             strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                             strSQL = strSQL & "N'" & iReaderIndexOP + 1 & "',"
                             strSQL = strSQL & "N'',"
-                            strSQL = strSQL & "N'" & iEREIndex & "',"
-                            strSQL = strSQL & "N'" & iReaderGroup & "',"
+                            strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                             iReaderIndexOP = iReaderIndexOP + 2
                             iDoorIndexOP = iDoorIndexOP + 1
-                            iIFIndex = iIFIndex + 2
-                            iEREIndex = iEREIndex + 2
-                            iReaderGroup = iReaderGroup + 2
+                            iDoorExitIndex = iDoorExitIndex + 2
+                            iDoorContactIndex = iDoorContactIndex + 2
+                            iDoorRelayIndex = iDoorRelayIndex + 2
                         Else
                             strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                             strSQL = strSQL & "N'',"
-                            strSQL = strSQL & "N'" & iIFIndex & "',"
-                            strSQL = strSQL & "N'" & iEREIndex & "',"
-                            strSQL = strSQL & "N'" & iReaderGroup & "',"
+                            strSQL = strSQL & "N'" & iDoorExitIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                             iReaderIndexOP = iReaderIndexOP + 1
                             iDoorIndexOP = iDoorIndexOP + 1
-                            iIFIndex = iIFIndex + 2
-                            iEREIndex = iEREIndex + 2
-                            iReaderGroup = iReaderGroup + 2
+                            iDoorExitIndex = iDoorExitIndex + 2
+                            iDoorContactIndex = iDoorContactIndex + 2
+                            iDoorRelayIndex = iDoorRelayIndex + 2
                         End If
 
                     End If
@@ -645,118 +645,118 @@ Partial Public Module DeviceInformationManagementFunctions
                         '1 Door 8 Reader
                         strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                         strSQL = strSQL & "N'',"
-                        strSQL = strSQL & "N'" & iIFIndex & "',"
-                        strSQL = strSQL & "N'" & iEREIndex & "',"
-                        strSQL = strSQL & "N'" & iReaderGroup & "',"
+                        strSQL = strSQL & "N'" & iDoorExitIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                         iReaderIndexOP = iReaderIndexOP + 1
                         iDoorIndexOP = iDoorIndexOP + 1
-                        iIFIndex = iIFIndex + 1
-                        iEREIndex = iEREIndex + 1
-                        iReaderGroup = iReaderGroup + 1
+                        iDoorExitIndex = iDoorExitIndex + 1
+                        iDoorContactIndex = iDoorContactIndex + 1
+                        iDoorRelayIndex = iDoorRelayIndex + 1
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 8 Reader
                         If iIndex <= 6 Then
                             strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                             strSQL = strSQL & "N'',"
-                            strSQL = strSQL & "N'" & iIFIndex & "',"
-                            strSQL = strSQL & "N'" & iEREIndex & "',"
-                            strSQL = strSQL & "N'" & iReaderGroup & "',"
+                            strSQL = strSQL & "N'" & iDoorExitIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                             iReaderIndexOP = iReaderIndexOP + 1
                             iDoorIndexOP = iDoorIndexOP + 1
-                            iIFIndex = iIFIndex + 1
-                            iEREIndex = iEREIndex + 1
-                            iReaderGroup = iReaderGroup + 1
+                            iDoorExitIndex = iDoorExitIndex + 1
+                            iDoorContactIndex = iDoorContactIndex + 1
+                            iDoorRelayIndex = iDoorRelayIndex + 1
                         Else
                             strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                             strSQL = strSQL & "N'" & iReaderIndexOP + 1 & "',"
                             strSQL = strSQL & "N'',"
-                            strSQL = strSQL & "N'" & iEREIndex & "',"
-                            strSQL = strSQL & "N'" & iReaderGroup & "',"
+                            strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                             iReaderIndexOP = iReaderIndexOP + 2
                             iDoorIndexOP = iDoorIndexOP + 1
-                            iIFIndex = iIFIndex + 2
-                            iEREIndex = iEREIndex + 2
-                            iReaderGroup = iReaderGroup + 2
+                            iDoorExitIndex = iDoorExitIndex + 2
+                            iDoorContactIndex = iDoorContactIndex + 2
+                            iDoorRelayIndex = iDoorRelayIndex + 2
                         End If
                     ElseIf strDoorControlType = "2" Then
                         '3 Door 8 Reader
                         If iIndex <= 4 Then
                             strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                             strSQL = strSQL & "N'',"
-                            strSQL = strSQL & "N'" & iIFIndex & "',"
-                            strSQL = strSQL & "N'" & iEREIndex & "',"
-                            strSQL = strSQL & "N'" & iReaderGroup & "',"
+                            strSQL = strSQL & "N'" & iDoorExitIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                             iReaderIndexOP = iReaderIndexOP + 1
                             iDoorIndexOP = iDoorIndexOP + 1
-                            iIFIndex = iIFIndex + 1
-                            iEREIndex = iEREIndex + 1
-                            iReaderGroup = iReaderGroup + 1
+                            iDoorExitIndex = iDoorExitIndex + 1
+                            iDoorContactIndex = iDoorContactIndex + 1
+                            iDoorRelayIndex = iDoorRelayIndex + 1
                         Else
                             strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                             strSQL = strSQL & "N'" & iReaderIndexOP + 1 & "',"
                             strSQL = strSQL & "N'',"
-                            strSQL = strSQL & "N'" & iEREIndex & "',"
-                            strSQL = strSQL & "N'" & iReaderGroup & "',"
+                            strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                             iReaderIndexOP = iReaderIndexOP + 2
                             iDoorIndexOP = iDoorIndexOP + 1
-                            iIFIndex = iIFIndex + 2
-                            iEREIndex = iEREIndex + 2
-                            iReaderGroup = iReaderGroup + 2
+                            iDoorExitIndex = iDoorExitIndex + 2
+                            iDoorContactIndex = iDoorContactIndex + 2
+                            iDoorRelayIndex = iDoorRelayIndex + 2
                         End If
                     ElseIf strDoorControlType = "3" Then
                         '4 Door 8 Reader
                         If iIndex <= 2 Then
                             strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                             strSQL = strSQL & "N'',"
-                            strSQL = strSQL & "N'" & iIFIndex & "',"
-                            strSQL = strSQL & "N'" & iEREIndex & "',"
-                            strSQL = strSQL & "N'" & iReaderGroup & "',"
+                            strSQL = strSQL & "N'" & iDoorExitIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                             iReaderIndexOP = iReaderIndexOP + 1
                             iDoorIndexOP = iDoorIndexOP + 1
-                            iIFIndex = iIFIndex + 1
-                            iEREIndex = iEREIndex + 1
-                            iReaderGroup = iReaderGroup + 1
+                            iDoorExitIndex = iDoorExitIndex + 1
+                            iDoorContactIndex = iDoorContactIndex + 1
+                            iDoorRelayIndex = iDoorRelayIndex + 1
                         Else
                             strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                             strSQL = strSQL & "N'" & iReaderIndexOP + 1 & "',"
                             strSQL = strSQL & "N'',"
-                            strSQL = strSQL & "N'" & iEREIndex & "',"
-                            strSQL = strSQL & "N'" & iReaderGroup & "',"
+                            strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                            strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                             iReaderIndexOP = iReaderIndexOP + 2
                             iDoorIndexOP = iDoorIndexOP + 1
-                            iIFIndex = iIFIndex + 2
-                            iEREIndex = iEREIndex + 2
-                            iReaderGroup = iReaderGroup + 2
+                            iDoorExitIndex = iDoorExitIndex + 2
+                            iDoorContactIndex = iDoorContactIndex + 2
+                            iDoorRelayIndex = iDoorRelayIndex + 2
                         End If
                     ElseIf strDoorControlType = "4" Then
                         '8 Door 8 Reader
                         strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                         strSQL = strSQL & "N'" & iReaderIndexOP + 1 & "',"
                         strSQL = strSQL & "N'',"
-                        strSQL = strSQL & "N'" & iEREIndex & "',"
-                        strSQL = strSQL & "N'" & iReaderGroup & "',"
+                        strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                         iReaderIndexOP = iReaderIndexOP + 2
                         iDoorIndexOP = iDoorIndexOP + 1
-                        iIFIndex = iIFIndex + 2
-                        iEREIndex = iEREIndex + 2
-                        iReaderGroup = iReaderGroup + 2
+                        iDoorExitIndex = iDoorExitIndex + 2
+                        iDoorContactIndex = iDoorContactIndex + 2
+                        iDoorRelayIndex = iDoorRelayIndex + 2
                     End If
                 ElseIf strDeviceType = "VC2" Then
                     If strDoorControlType = "0" Then
                         '1 Door 2 Reader 
                         strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                         strSQL = strSQL & "N'',"
-                        strSQL = strSQL & "N'" & iIFIndex & "',"
-                        strSQL = strSQL & "N'" & iEREIndex & "',"
-                        strSQL = strSQL & "N'" & iReaderGroup & "',"
+                        strSQL = strSQL & "N'" & iDoorExitIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                         iReaderIndexOP = iReaderIndexOP + 1
 
@@ -765,8 +765,8 @@ Partial Public Module DeviceInformationManagementFunctions
                         strSQL = strSQL & "N'" & iReaderIndexOP & "',"
                         strSQL = strSQL & "N'" & iReaderIndexOP + 1 & "',"
                         strSQL = strSQL & "N'',"
-                        strSQL = strSQL & "N'" & iEREIndex & "',"
-                        strSQL = strSQL & "N'" & iReaderGroup & "',"
+                        strSQL = strSQL & "N'" & iDoorContactIndex & "',"
+                        strSQL = strSQL & "N'" & iDoorRelayIndex & "',"
 
                         iReaderIndexOP = iReaderIndexOP + 2
 
@@ -774,9 +774,9 @@ Partial Public Module DeviceInformationManagementFunctions
                     ' These four steps apply to both VC2 layouts; only the reader step differs
                     ' between them.
                     iDoorIndexOP = iDoorIndexOP + 1
-                    iIFIndex = iIFIndex + 2
-                    iEREIndex = iEREIndex + 2
-                    iReaderGroup = iReaderGroup + 2
+                    iDoorExitIndex = iDoorExitIndex + 2
+                    iDoorContactIndex = iDoorContactIndex + 2
+                    iDoorRelayIndex = iDoorRelayIndex + 2
                 End If
 
                 strSQL = strSQL & "N'" & "" & "',"
@@ -793,7 +793,7 @@ Partial Public Module DeviceInformationManagementFunctions
         Using waitDialog As New DevExpress.Utils.WaitDialogForm(strDeviceName & "-System_Device_Input", msg0201, New Size(1200, 80))
             iInputIndexOP = 1
             strInputEnable = CStr(0)
-            strInputTimeschedule = CStr(0)
+            strInputType = CStr(0)
             strInputDesc = ""
 
             For iIndex = 1 To giTotalInputCount
@@ -803,18 +803,18 @@ Partial Public Module DeviceInformationManagementFunctions
                         strInputEnable = 1
                         ' VC2M "0": positions 1 and 2 (IDs 1 and 2) are contacts with type 1;
                         ' positions 3 and 4 (IDs 9 and 10) are exits with type 2.
-                        strInputTimeschedule = IIf(iIndex <= 2, 1, 2)
+                        strInputType = IIf(iIndex <= 2, 1, 2)
                         strInputDesc = IIf(iIndex <= 2, "_" & cit0017, "_" & cit0016)
 
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 2 Reader   
                         If iIndex = 1 Then
                             strInputEnable = 1
-                            strInputTimeschedule = 1
+                            strInputType = 1
                             strInputDesc = "_" & cit0017
                         Else
                             strInputEnable = 0
-                            strInputTimeschedule = 0
+                            strInputType = 0
                             strInputDesc = ""
                         End If
                     End If
@@ -823,33 +823,33 @@ Partial Public Module DeviceInformationManagementFunctions
                     If strDoorControlType = "0" Then
                         '1 Door 4 Reader
                         strInputEnable = 1
-                        strInputTimeschedule = IIf(iIndex Mod 2 = 0, 1, 2)
+                        strInputType = IIf(iIndex Mod 2 = 0, 1, 2)
                         strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "_" & cit0016)
 
                     ElseIf strDoorControlType = "2" Then
                         '2 Door 4 Reader
                         If iIndex <= 4 Then
                             strInputEnable = 1
-                            strInputTimeschedule = IIf(iIndex Mod 2 = 0, 1, 2)
+                            strInputType = IIf(iIndex Mod 2 = 0, 1, 2)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "_" & cit0016)
                         ElseIf iIndex <= 6 Then
                             strInputEnable = IIf(iIndex Mod 2 = 0, 1, 0)
-                            strInputTimeschedule = IIf(iIndex Mod 2 = 0, 1, 0)
+                            strInputType = IIf(iIndex Mod 2 = 0, 1, 0)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "")
                         Else
                             strInputEnable = 0
-                            strInputTimeschedule = 0
+                            strInputType = 0
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "1" Then
                         '4 Door 4 Reader
                         If iIndex <= 4 Then
                             strInputEnable = IIf(iIndex Mod 2 = 0, 1, 0)
-                            strInputTimeschedule = IIf(iIndex Mod 2 = 0, 1, 0)
+                            strInputType = IIf(iIndex Mod 2 = 0, 1, 0)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "")
                         Else
                             strInputEnable = 0
-                            strInputTimeschedule = 0
+                            strInputType = 0
                             strInputDesc = ""
                         End If
                     End If
@@ -860,63 +860,63 @@ Partial Public Module DeviceInformationManagementFunctions
                         strInputEnable = 1
                         ' VC8 "0": inputs 1-8 are contacts with type 1, and inputs 9-16 are exits
                         ' with type 2.
-                        strInputTimeschedule = IIf(iIndex <= 8, 1, 2)
+                        strInputType = IIf(iIndex <= 8, 1, 2)
                         strInputDesc = IIf(iIndex <= 8, "_" & cit0017, "_" & cit0016)
 
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 8 Reader
                         If iIndex <= 7 Then
                             strInputEnable = 1
-                            strInputTimeschedule = 1
+                            strInputType = 1
                             strInputDesc = "_" & cit0017
                         ElseIf (iIndex >= 9) And (iIndex <= 14) Then
                             strInputEnable = 1
-                            strInputTimeschedule = 2
+                            strInputType = 2
                             strInputDesc = "_" & cit0016
                         Else
                             strInputEnable = 0
-                            strInputTimeschedule = 0
+                            strInputType = 0
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "2" Then
                         '3 Door 8 Reader
                         If iIndex <= 5 Or iIndex = 7 Then
                             strInputEnable = 1
-                            strInputTimeschedule = 1
+                            strInputType = 1
                             strInputDesc = "_" & cit0017
                         ElseIf (iIndex >= 9) And (iIndex <= 12) Then
                             strInputEnable = 1
-                            strInputTimeschedule = 2
+                            strInputType = 2
                             strInputDesc = "_" & cit0016
                         Else
                             strInputEnable = 0
-                            strInputTimeschedule = 0
+                            strInputType = 0
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "3" Then
                         '4 Door 8 Reader
                         If iIndex <= 3 Or iIndex = 5 Or iIndex = 7 Then
                             strInputEnable = 1
-                            strInputTimeschedule = 1
+                            strInputType = 1
                             strInputDesc = "_" & cit0017
                         ElseIf (iIndex >= 9) And (iIndex <= 10) Then
                             strInputEnable = 1
-                            strInputTimeschedule = 2
+                            strInputType = 2
                             strInputDesc = "_" & cit0016
                         Else
                             strInputEnable = 0
-                            strInputTimeschedule = 0
+                            strInputType = 0
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "4" Then
                         '8 Door 8 Reader
                         If iIndex = 1 Or iIndex = 3 Or iIndex = 5 Or iIndex = 7 Then
                             strInputEnable = 1
-                            strInputTimeschedule = 1
+                            strInputType = 1
                             strInputDesc = "_" & cit0017
                         Else
                             strInputEnable = 0
-                            strInputTimeschedule = 0
+                            strInputType = 0
                             strInputDesc = ""
                         End If
                     End If
@@ -926,29 +926,29 @@ Partial Public Module DeviceInformationManagementFunctions
                         '1 Door 2 Reader
                         If iIndex <= 4 Then
                             strInputEnable = 1
-                            strInputTimeschedule = IIf(iIndex Mod 2 = 0, 1, 2)
+                            strInputType = IIf(iIndex Mod 2 = 0, 1, 2)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "_" & cit0016)
                         Else
                             strInputEnable = 0
-                            strInputTimeschedule = 0
+                            strInputType = 0
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 2 Reader
                         If iIndex <= 4 Then
                             strInputEnable = IIf(iIndex Mod 2 = 0, 1, 0)
-                            strInputTimeschedule = IIf(iIndex Mod 2 = 0, 1, 0)
+                            strInputType = IIf(iIndex Mod 2 = 0, 1, 0)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "")
                         Else
                             strInputEnable = 0
-                            strInputTimeschedule = 0
+                            strInputType = 0
                             strInputDesc = ""
                         End If
 
                     End If
                 Else
                     strInputEnable = 0
-                    strInputTimeschedule = 0
+                    strInputType = 0
                     strInputDesc = ""
                 End If
 
@@ -983,16 +983,15 @@ Partial Public Module DeviceInformationManagementFunctions
                 strSQL = strSQL & "N'" & strInputEnable & "',"
                 strSQL = strSQL & "N'" & itm1003 & "',"
                 strSQL = strSQL & "N'" & itm1003 & "',"
-                ' Despite its name, strInputTimeschedule fills the InputType column, because
-                ' values are matched to columns by position. InputTimeschedule itself receives the
-                ' "0" appended two values later. Values used here: 1 for inputs that a door names
-                ' as DoorContact (named with cit0017), 2 for the door exit inputs (named with
-                ' cit0016), 0 for unused inputs.
-                strSQL = strSQL & "N'" & strInputTimeschedule & "',"
+                ' strInputType fills InputType; InputTimeschedule receives the "0" appended two
+                ' values later. Values used here: 1 for inputs that a door names as DoorContact
+                ' (named with cit0017), 2 for the door exit inputs (named with cit0016), 0 for
+                ' unused inputs.
+                strSQL = strSQL & "N'" & strInputType & "',"
 
                 ' Under Option Strict Off the text is converted to a number for this comparison,
                 ' so "1" equals 1. InputNONC is 1 only for InputType 1 inputs.
-                If strInputTimeschedule = 1 Then
+                If strInputType = 1 Then
                     strSQL = strSQL & "N'" & 1 & "',"
                 Else
                     strSQL = strSQL & "N'" & 0 & "',"
@@ -1127,7 +1126,7 @@ Partial Public Module DeviceInformationManagementFunctions
 #Region "Insert System_Device_Input_OutputTime default data"
         Using waitDialog As New DevExpress.Utils.WaitDialogForm(strDeviceName & "-System_Device_Input_OutputTime", msg0201, New Size(1200, 80))
 
-            iLastOption = 7
+            iLastEventNo = 7
 
             ' iInputIndexOP is reused as the loop counter; the system input block resets it before
             ' numbering.
@@ -1145,37 +1144,37 @@ Partial Public Module DeviceInformationManagementFunctions
                     strInputID = CStr(iInputIndexOP)
                 End If
 
-                ' 8 options × giTotalSenseCount rows per input, e.g. VC8: 16 inputs × 8 × 8 =
+                ' 8 event numbers × giTotalOutputCount rows per input, e.g. VC8: 16 inputs × 8 × 8 =
                 ' 1024.
-                For iOptionIndex As Integer = 0 To iLastOption
-                    For iEventIndex As Integer = 1 To giTotalSenseCount
+                For iEventNo As Integer = 0 To iLastEventNo
+                    For iLocalOutputID As Integer = 1 To giTotalOutputCount
                         Dim strEvtID As String = strInputID
-                        Dim strEvtNo As String = iOptionIndex.ToString
-                        Dim strLcOupID As String = iEventIndex.ToString
+                        Dim strEvtNo As String = iEventNo.ToString
+                        Dim strLcOupID As String = iLocalOutputID.ToString
                         Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.EvtID = strEvtID AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                         If lstFound.Count > 0 Then
-                            rlsmode = lstFound(0).LcOupMode
-                            rlshot = lstFound(0).LcOupOnTime
-                            rlscold = lstFound(0).LcOupOffTime
-                            rlsopcnt = lstFound(0).LcOupOpCount
+                            strOutputMode = lstFound(0).LcOupMode
+                            strOutputONTime = lstFound(0).LcOupOnTime
+                            strOutputOFFTime = lstFound(0).LcOupOffTime
+                            strOutputOPCount = lstFound(0).LcOupOpCount
                         Else
-                            rlsmode = CStr(3)
-                            rlshot = "0"
-                            rlscold = "0"
-                            rlsopcnt = "0"
+                            strOutputMode = CStr(3)
+                            strOutputONTime = "0"
+                            strOutputOFFTime = "0"
+                            strOutputOPCount = "0"
                         End If
                         Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(1), _
-                                                    strInputID, CStr(iOptionIndex), _
-                                                    CStr(iEventIndex), rlsmode, rlshot, rlscold, rlsopcnt)
+                                                    strInputID, CStr(iEventNo), _
+                                                    CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                     Next
                 Next
 
-                ' One link row per sense index, written directly with mode "3" and zeros and no
+                ' One link row per local output, written directly with mode "3" and zeros and no
                 ' lookup. "0" marks physical inputs here; the later block uses "1" for system
                 ' inputs.
-                For iEventLinkIndex As Integer = 1 To giTotalSenseCount
+                For iLocalOutputID As Integer = 1 To giTotalOutputCount
                     InsertEventLocalLinkOutput(strSystemWorkID, strDeviceID, CStr(0), _
-                                               strInputID, CStr(iEventLinkIndex), CStr(3), "0", "0", "0")
+                                               strInputID, CStr(iLocalOutputID), CStr(3), "0", "0", "0")
                 Next
 
             Next
@@ -1184,12 +1183,12 @@ Partial Public Module DeviceInformationManagementFunctions
 #End Region
 
 #Region "Insert System_Device_Input default data"
-        ' These rows also go into System_Device_Input, one per giTotalOutputCount, which is 4 for
-        ' every model. Their IDs restart at 1 and repeat the physical input IDs. InputStatusType
+        ' These rows also go into System_Device_Input, one per giTotalSystemInputCount, which is
+        ' 4 for every model. Their IDs restart at 1 and repeat the physical input IDs. InputStatusType
         ' ("1" here, "0" above) and the "-System" name set them apart.
         Using waitDialog As New DevExpress.Utils.WaitDialogForm(strDeviceName & "-System_Device_Input", msg0201, New Size(1200, 80))
             iInputIndexOP = 1
-            For iIndex = 1 To giTotalOutputCount
+            For iIndex = 1 To giTotalSystemInputCount
 
                 strSQL = "INSERT INTO System_Device_Input"
                 strSQL = strSQL & " (SystemWorkID, DeviceID,InputID, InputStatusType, InputOPType, InputName, InputEnable, InputLocationArea, InputLocationFloor, InputType, InputNONC, InputTimeschedule, InputDoorContactAlarmEnable, InputDoorContactOutput, InputDoorOpenAlarmEnable, InputDoorOpenAlarmDelayTime, InputDoorForcedOpenAlarmEnable, InputDoorForcedOpenAlarmDelayTime, InputMemo, LastUpdateDateTime, LastUpdateLoginID, LastUpdateIP)"
@@ -1214,18 +1213,18 @@ Partial Public Module DeviceInformationManagementFunctions
                 ' past 4 would get 3, but the counts above never reach it.
                 Select Case iIndex
                     Case 1
-                        strInputTimeschedule = CStr(3)
+                        strInputType = CStr(3)
                     Case 2
-                        strInputTimeschedule = CStr(4)
+                        strInputType = CStr(4)
                     Case 3
-                        strInputTimeschedule = CStr(5)
+                        strInputType = CStr(5)
                     Case 4
-                        strInputTimeschedule = CStr(6)
+                        strInputType = CStr(6)
                     Case Else
-                        strInputTimeschedule = CStr(3)
+                        strInputType = CStr(3)
                 End Select
 
-                strSQL = strSQL & "N'" & strInputTimeschedule & "',"
+                strSQL = strSQL & "N'" & strInputType & "',"
                 ' InputNONC, then InputTimeschedule, then six zeros for the contact-alarm,
                 ' contact-output, open-alarm and forced-open fields.
                 strSQL = strSQL & "N'" & CStr(0) & "',"
@@ -1252,38 +1251,38 @@ Partial Public Module DeviceInformationManagementFunctions
 #Region "Insert System_Device_Input_OutputTime default data"
         Using waitDialog As New DevExpress.Utils.WaitDialogForm(strDeviceName & "-System_Device_Input_OutputTime", msg0201, New Size(1200, 80))
 
-            ' Options 0 to 4 here, so 5 × giTotalSenseCount rows per system input, under object
-            ' type "2".
-            iLastOption = 4
-            For iInputIndexOP = 1 To giTotalOutputCount
+            ' Event numbers 0 to 4 here, so 5 × giTotalOutputCount rows per system input, under
+            ' event type "2".
+            iLastEventNo = 4
+            For iInputIndexOP = 1 To giTotalSystemInputCount
 
-                For iOptionIndex As Integer = 0 To iLastOption
-                    For iEventIndex As Integer = 1 To giTotalSenseCount
+                For iEventNo As Integer = 0 To iLastEventNo
+                    For iLocalOutputID As Integer = 1 To giTotalOutputCount
                         Dim strEvtID As String = iInputIndexOP.ToString
-                        Dim strEvtNo As String = iOptionIndex.ToString
-                        Dim strLcOupID As String = iEventIndex.ToString
+                        Dim strEvtNo As String = iEventNo.ToString
+                        Dim strLcOupID As String = iLocalOutputID.ToString
                         Dim lstFound As List(Of DvcEvtLcOupTimeDef) = lstDvcEvtLcOupTimeDef.FindAll(Function(item As DvcEvtLcOupTimeDef) item.DvcType = strDeviceType AndAlso item.EvtID = strEvtID AndAlso item.EvtNo = strEvtNo AndAlso item.LcOupID = strLcOupID)
                         If lstFound.Count > 0 Then
-                            rlsmode = lstFound(0).LcOupMode
-                            rlshot = lstFound(0).LcOupOnTime
-                            rlscold = lstFound(0).LcOupOffTime
-                            rlsopcnt = lstFound(0).LcOupOpCount
+                            strOutputMode = lstFound(0).LcOupMode
+                            strOutputONTime = lstFound(0).LcOupOnTime
+                            strOutputOFFTime = lstFound(0).LcOupOffTime
+                            strOutputOPCount = lstFound(0).LcOupOpCount
                         Else
-                            rlsmode = CStr(3)
-                            rlshot = "0"
-                            rlscold = "0"
-                            rlsopcnt = "0"
+                            strOutputMode = CStr(3)
+                            strOutputONTime = "0"
+                            strOutputOFFTime = "0"
+                            strOutputOPCount = "0"
                         End If
 
                         Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(2), _
-                                                    CStr(iInputIndexOP), CStr(iOptionIndex), _
-                                                    CStr(iEventIndex), rlsmode, rlshot, rlscold, rlsopcnt)
+                                                    CStr(iInputIndexOP), CStr(iEventNo), _
+                                                    CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                     Next
                 Next
 
-                For iEventLinkIndex As Integer = 1 To giTotalSenseCount
+                For iLocalOutputID As Integer = 1 To giTotalOutputCount
                     InsertEventLocalLinkOutput(strSystemWorkID, strDeviceID, CStr(1), _
-                                               CStr(iInputIndexOP), CStr(iEventLinkIndex), CStr(3), "0", "0", "0")
+                                               CStr(iInputIndexOP), CStr(iLocalOutputID), CStr(3), "0", "0", "0")
                 Next
 
             Next
@@ -1295,31 +1294,30 @@ Partial Public Module DeviceInformationManagementFunctions
         Using waitDialog As New DevExpress.Utils.WaitDialogForm(strDeviceName & "-System_Device_Output", msg0201, New Size(1200, 80))
 
             Dim strOutputEnable As String
-            Dim strOutputTimeschedule As String
+            Dim strOutputType As String
             Dim strOutputDesc As String
 
             iOutputIndexOP = 1
-            ' The number of output rows follows giTotalSenseCount, not giTotalOutputCount: 2 for
-            ' VC2M, 8 for the other models. Output IDs are iIndex. The enabled outputs are exactly
+            ' There are giTotalOutputCount output rows: 2 for VC2M, 8 for the other models. Output IDs are iIndex. The enabled outputs are exactly
             ' the DoorRelay numbers from the door block, e.g. VC8 "3" enables 1, 2, 3, 5 and 7.
-            For iIndex = 1 To giTotalSenseCount
+            For iIndex = 1 To giTotalOutputCount
                 strOutputEnable = CStr(0)
-                strOutputTimeschedule = CStr(0)
+                strOutputType = CStr(0)
                 strOutputDesc = ""
 
                 If strDeviceType = "VC2M" Then
                     If strDoorControlType = "0" Then
                         strOutputEnable = 1
-                        strOutputTimeschedule = 1
+                        strOutputType = 1
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
 
                     ElseIf iIndex <= 1 Then
                         strOutputEnable = 1
-                        strOutputTimeschedule = 1
+                        strOutputType = 1
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                     Else
                         strOutputEnable = 0
-                        strOutputTimeschedule = 0
+                        strOutputType = 0
                         strOutputDesc = ""
                     End If
 
@@ -1327,28 +1325,28 @@ Partial Public Module DeviceInformationManagementFunctions
                     If strDoorControlType = "0" Then
                         '1 Door 4 Reader 
                         strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                        strOutputTimeschedule = IIf(iIndex Mod 2 = 0, 0, 1)
+                        strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
 
                     ElseIf strDoorControlType = "2" Then
                         '2 Door 4 Reader
                         If iIndex <= 6 Then
                             strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                            strOutputTimeschedule = IIf(iIndex Mod 2 = 0, 0, 1)
+                            strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
                             strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                         Else
                             strOutputEnable = 0
-                            strOutputTimeschedule = 0
+                            strOutputType = 0
                             strOutputDesc = ""
                         End If
                     ElseIf iIndex <= 4 Then
                         strOutputEnable = 1
                         strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                        strOutputTimeschedule = IIf(iIndex Mod 2 = 0, 0, 1)
+                        strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                     Else
                         strOutputEnable = 0
-                        strOutputTimeschedule = 0
+                        strOutputType = 0
                         strOutputDesc = ""
                     End If
 
@@ -1357,29 +1355,29 @@ Partial Public Module DeviceInformationManagementFunctions
                     If strDoorControlType = "0" Then
                         '1 Door 8 Reader
                         strOutputEnable = 1
-                        strOutputTimeschedule = 1
+                        strOutputType = 1
                         strOutputDesc = "_" & cit0018
 
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 8 Reader
                         If iIndex <= 7 Then
                             strOutputEnable = 1
-                            strOutputTimeschedule = 1
+                            strOutputType = 1
                             strOutputDesc = "_" & cit0018
                         Else
                             strOutputEnable = 0
-                            strOutputTimeschedule = 0
+                            strOutputType = 0
                             strOutputDesc = ""
                         End If
                     ElseIf strDoorControlType = "2" Then
                         '3 Door 8 Reader
                         If iIndex <= 4 Or iIndex = 5 Or iIndex = 7 Then
                             strOutputEnable = 1
-                            strOutputTimeschedule = 1
+                            strOutputType = 1
                             strOutputDesc = "_" & cit0018
                         Else
                             strOutputEnable = 0
-                            strOutputTimeschedule = 0
+                            strOutputType = 0
                             strOutputDesc = ""
                         End If
                     ElseIf strDoorControlType = "3" Then
@@ -1387,22 +1385,22 @@ Partial Public Module DeviceInformationManagementFunctions
                         If iIndex <= 2 Or iIndex = 3 Or iIndex = 5 _
                             Or iIndex = 7 Then
                             strOutputEnable = 1
-                            strOutputTimeschedule = 1
+                            strOutputType = 1
                             strOutputDesc = "_" & cit0018
                         Else
                             strOutputEnable = 0
-                            strOutputTimeschedule = 0
+                            strOutputType = 0
                             strOutputDesc = ""
                         End If
                     ElseIf strDoorControlType = "4" Then
                         '8 Door 8 Reader
                         If iIndex = 1 Or iIndex = 3 Or iIndex = 5 Or iIndex = 7 Then
                             strOutputEnable = 1
-                            strOutputTimeschedule = 1
+                            strOutputType = 1
                             strOutputDesc = "_" & cit0018
                         Else
                             strOutputEnable = 0
-                            strOutputTimeschedule = 0
+                            strOutputType = 0
                             strOutputDesc = ""
                         End If
                     End If
@@ -1412,26 +1410,26 @@ Partial Public Module DeviceInformationManagementFunctions
                         '1 Door 2 Reader
                         If iIndex <= 4 Then
                             strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                            strOutputTimeschedule = IIf(iIndex Mod 2 = 0, 0, 1)
+                            strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
                             strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                         Else
                             strOutputEnable = 0
-                            strOutputTimeschedule = 0
+                            strOutputType = 0
                             strOutputDesc = ""
                         End If
                     ElseIf iIndex <= 1 Then
                         strOutputEnable = 1
                         strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                        strOutputTimeschedule = IIf(iIndex Mod 2 = 0, 0, 1)
+                        strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                     Else
                         strOutputEnable = 0
-                        strOutputTimeschedule = 0
+                        strOutputType = 0
                         strOutputDesc = ""
                     End If
                 Else
                     strOutputEnable = 0
-                    strOutputTimeschedule = 0
+                    strOutputType = 0
                     strOutputDesc = ""
                 End If
 
@@ -1447,9 +1445,9 @@ Partial Public Module DeviceInformationManagementFunctions
                 strSQL = strSQL & "N'" & strOutputEnable & "',"
                 strSQL = strSQL & "N'" & itm1003 & "',"
                 strSQL = strSQL & "N'" & itm1003 & "',"
-                ' strOutputTimeschedule fills OutputType by position. OutputTimeschedule and
+                ' strOutputType fills OutputType by position. OutputTimeschedule and
                 ' OutputTimescheduleOption both receive the "0" values that follow.
-                strSQL = strSQL & "N'" & strOutputTimeschedule & "',"
+                strSQL = strSQL & "N'" & strOutputType & "',"
                 strSQL = strSQL & "N'0',"
                 strSQL = strSQL & "N'0',"
 
