@@ -231,7 +231,7 @@ Partial Public Module DeviceInformationManagementFunctions
                     Else
                         ' With no matching default, strOutputMode is "3" and the three remaining
                         ' values are "0". Every lookup below repeats this fallback.
-                        strOutputMode = CStr(3)
+                        strOutputMode = CStr(OUTPUT_OP_STAY)
                         strOutputONTime = "0"
                         strOutputOFFTime = "0"
                         strOutputOPCount = "0"
@@ -241,7 +241,7 @@ Partial Public Module DeviceInformationManagementFunctions
                     ' "0", physical inputs "1" and system inputs "2". After the local output ID
                     ' come strOutputMode, strOutputONTime, strOutputOFFTime and strOutputOPCount,
                     ' taken from LcOupMode, LcOupOnTime, LcOupOffTime and LcOupOpCount.
-                    Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(3), _
+                    Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(EVENT_TYPE_SYSTEM), _
                                                 "1", CStr(iEventNo), _
                                                 CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                 Next
@@ -265,7 +265,7 @@ Partial Public Module DeviceInformationManagementFunctions
                 ' Right("00" & n, 2) pads to two digits, e.g. reader 7 becomes ".07". No count
                 ' here exceeds 16, so nothing is cut off.
                 strSQL = strSQL & "N'" & strSqlDeviceName & "_" & cit0013 & "." & Right("00" & iIndex.ToString, 2) & "',"
-                strSQL = strSQL & "N'" & CStr(1) & "',"
+                strSQL = strSQL & "N'" & CStr(ENABLE) & "',"
 
                 ' ReaderInOut is "1" only for the second reader of a paired door, which the door
                 ' block stores as DoorExitReader; every other reader gets "0". Example: VC8 "3"
@@ -397,7 +397,7 @@ Partial Public Module DeviceInformationManagementFunctions
                 ' come ReaderAccessLevel "0", then ReaderModeLevel, ReaderAntipassbackLevel and
                 ' ReaderAntipassbackModeLevel, all "3". Every column from ReaderPINLevel through
                 ' ReaderTryOutAlarmResetTime is "0".
-                strSQL = strSQL & "N'" & CStr(1) & "',"
+                strSQL = strSQL & "N'" & CStr(ENABLE) & "',"
                 strSQL = strSQL & "N'0',"
                 strSQL = strSQL & "N'3',"
                 strSQL = strSQL & "N'3',"
@@ -408,20 +408,20 @@ Partial Public Module DeviceInformationManagementFunctions
                 strSQL = strSQL & "N'0',"
                 strSQL = strSQL & "N'" & 0 & "',"
                 strSQL = strSQL & "N'0',"
+                strSQL = strSQL & "N'" & DISABLE & "',"
+                strSQL = strSQL & "N'" & 0 & "',"
+                strSQL = strSQL & "N'" & DISABLE & "',"
+                strSQL = strSQL & "N'" & 0 & "',"
+                strSQL = strSQL & "N'" & DISABLE & "',"
+                strSQL = strSQL & "N'" & 0 & "',"
+                strSQL = strSQL & "N'" & DISABLE & "',"
+                strSQL = strSQL & "N'" & 0 & "',"
+                strSQL = strSQL & "N'" & DISABLE & "',"
+                strSQL = strSQL & "N'" & 0 & "',"
+                strSQL = strSQL & "N'" & DISABLE & "',"
                 strSQL = strSQL & "N'" & 0 & "',"
                 strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
+                strSQL = strSQL & "N'" & DISABLE & "',"
                 strSQL = strSQL & "N'" & 0 & "',"
                 strSQL = strSQL & "N'" & 0 & "',"
                 strSQL = strSQL & "N'" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -462,13 +462,13 @@ Partial Public Module DeviceInformationManagementFunctions
                             strOutputOFFTime = lstFound(0).LcOupOffTime
                             strOutputOPCount = lstFound(0).LcOupOpCount
                         Else
-                            strOutputMode = CStr(3)
+                            strOutputMode = CStr(OUTPUT_OP_STAY)
                             strOutputONTime = "0"
                             strOutputOFFTime = "0"
                             strOutputOPCount = "0"
                         End If
 
-                        Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(0), _
+                        Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(EVENT_TYPE_READER), _
                                                     CStr(iReaderIndexOP), CStr(iEventNo), _
                                                     CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                     Next
@@ -488,13 +488,13 @@ Partial Public Module DeviceInformationManagementFunctions
                             strOutputOFFTime = lstFound(0).LcOupOffTime
                             strOutputOPCount = lstFound(0).LcOupOpCount
                         Else
-                            strOutputMode = CStr(3)
+                            strOutputMode = CStr(OUTPUT_OP_STAY)
                             strOutputONTime = "0"
                             strOutputOFFTime = "0"
                             strOutputOPCount = "0"
                         End If
 
-                        Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(0), _
+                        Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(EVENT_TYPE_READER), _
                                                     CStr(iReaderIndexOP), CStr(iEventNo), _
                                                     CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                     Next
@@ -541,7 +541,7 @@ Partial Public Module DeviceInformationManagementFunctions
 
                 strSQL = strSQL & "N'" & CStr(iDoorIndexOP) & "',"
                 strSQL = strSQL & "N'" & strSqlDeviceName & "_" & cit0012 & "." & Right("00" & iIndex.ToString, 2) & "',"
-                strSQL = strSQL & "N'" & CStr(1) & "',"
+                strSQL = strSQL & "N'" & CStr(ENABLE) & "',"
                 strSQL = strSQL & "N'" & itm1003 & "',"
                 strSQL = strSQL & "N'" & itm1003 & "',"
 
@@ -792,29 +792,29 @@ Partial Public Module DeviceInformationManagementFunctions
 #Region "Insert System_Device_Input default data"
         Using waitDialog As New DevExpress.Utils.WaitDialogForm(strDeviceName & "-System_Device_Input", msg0201, New Size(1200, 80))
             iInputIndexOP = 1
-            strInputEnable = CStr(0)
-            strInputType = CStr(0)
+            strInputEnable = CStr(DISABLE)
+            strInputType = CStr(INPUT4_NORMAL)
             strInputDesc = ""
 
             For iIndex = 1 To giTotalInputCount
 
                 If strDeviceType = "VC2M" Then
                     If strDoorControlType = "0" Then
-                        strInputEnable = 1
+                        strInputEnable = ENABLE
                         ' VC2M "0": positions 1 and 2 (IDs 1 and 2) are contacts with type 1;
                         ' positions 3 and 4 (IDs 9 and 10) are exits with type 2.
-                        strInputType = IIf(iIndex <= 2, 1, 2)
+                        strInputType = IIf(iIndex <= 2, INPUT4_DOOR_CONTACT, INPUT4_EXIT)
                         strInputDesc = IIf(iIndex <= 2, "_" & cit0017, "_" & cit0016)
 
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 2 Reader   
                         If iIndex = 1 Then
-                            strInputEnable = 1
-                            strInputType = 1
+                            strInputEnable = ENABLE
+                            strInputType = INPUT4_DOOR_CONTACT
                             strInputDesc = "_" & cit0017
                         Else
-                            strInputEnable = 0
-                            strInputType = 0
+                            strInputEnable = DISABLE
+                            strInputType = INPUT4_NORMAL
                             strInputDesc = ""
                         End If
                     End If
@@ -822,34 +822,34 @@ Partial Public Module DeviceInformationManagementFunctions
                 ElseIf strDeviceType = "VC4" Then
                     If strDoorControlType = "0" Then
                         '1 Door 4 Reader
-                        strInputEnable = 1
-                        strInputType = IIf(iIndex Mod 2 = 0, 1, 2)
+                        strInputEnable = ENABLE
+                        strInputType = IIf(iIndex Mod 2 = 0, INPUT4_DOOR_CONTACT, INPUT4_EXIT)
                         strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "_" & cit0016)
 
                     ElseIf strDoorControlType = "2" Then
                         '2 Door 4 Reader
                         If iIndex <= 4 Then
-                            strInputEnable = 1
-                            strInputType = IIf(iIndex Mod 2 = 0, 1, 2)
+                            strInputEnable = ENABLE
+                            strInputType = IIf(iIndex Mod 2 = 0, INPUT4_DOOR_CONTACT, INPUT4_EXIT)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "_" & cit0016)
                         ElseIf iIndex <= 6 Then
-                            strInputEnable = IIf(iIndex Mod 2 = 0, 1, 0)
-                            strInputType = IIf(iIndex Mod 2 = 0, 1, 0)
+                            strInputEnable = IIf(iIndex Mod 2 = 0, ENABLE, DISABLE)
+                            strInputType = IIf(iIndex Mod 2 = 0, INPUT4_DOOR_CONTACT, INPUT4_NORMAL)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "")
                         Else
-                            strInputEnable = 0
-                            strInputType = 0
+                            strInputEnable = DISABLE
+                            strInputType = INPUT4_NORMAL
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "1" Then
                         '4 Door 4 Reader
                         If iIndex <= 4 Then
-                            strInputEnable = IIf(iIndex Mod 2 = 0, 1, 0)
-                            strInputType = IIf(iIndex Mod 2 = 0, 1, 0)
+                            strInputEnable = IIf(iIndex Mod 2 = 0, ENABLE, DISABLE)
+                            strInputType = IIf(iIndex Mod 2 = 0, INPUT4_DOOR_CONTACT, INPUT4_NORMAL)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "")
                         Else
-                            strInputEnable = 0
-                            strInputType = 0
+                            strInputEnable = DISABLE
+                            strInputType = INPUT4_NORMAL
                             strInputDesc = ""
                         End If
                     End If
@@ -857,66 +857,66 @@ Partial Public Module DeviceInformationManagementFunctions
                 ElseIf strDeviceType = "VC8" Then
                     If strDoorControlType = "0" Then
                         '1 Door 8 Reader 
-                        strInputEnable = 1
+                        strInputEnable = ENABLE
                         ' VC8 "0": inputs 1-8 are contacts with type 1, and inputs 9-16 are exits
                         ' with type 2.
-                        strInputType = IIf(iIndex <= 8, 1, 2)
+                        strInputType = IIf(iIndex <= 8, INPUT4_DOOR_CONTACT, INPUT4_EXIT)
                         strInputDesc = IIf(iIndex <= 8, "_" & cit0017, "_" & cit0016)
 
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 8 Reader
                         If iIndex <= 7 Then
-                            strInputEnable = 1
-                            strInputType = 1
+                            strInputEnable = ENABLE
+                            strInputType = INPUT4_DOOR_CONTACT
                             strInputDesc = "_" & cit0017
                         ElseIf (iIndex >= 9) And (iIndex <= 14) Then
-                            strInputEnable = 1
-                            strInputType = 2
+                            strInputEnable = ENABLE
+                            strInputType = INPUT4_EXIT
                             strInputDesc = "_" & cit0016
                         Else
-                            strInputEnable = 0
-                            strInputType = 0
+                            strInputEnable = DISABLE
+                            strInputType = INPUT4_NORMAL
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "2" Then
                         '3 Door 8 Reader
                         If iIndex <= 5 Or iIndex = 7 Then
-                            strInputEnable = 1
-                            strInputType = 1
+                            strInputEnable = ENABLE
+                            strInputType = INPUT4_DOOR_CONTACT
                             strInputDesc = "_" & cit0017
                         ElseIf (iIndex >= 9) And (iIndex <= 12) Then
-                            strInputEnable = 1
-                            strInputType = 2
+                            strInputEnable = ENABLE
+                            strInputType = INPUT4_EXIT
                             strInputDesc = "_" & cit0016
                         Else
-                            strInputEnable = 0
-                            strInputType = 0
+                            strInputEnable = DISABLE
+                            strInputType = INPUT4_NORMAL
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "3" Then
                         '4 Door 8 Reader
                         If iIndex <= 3 Or iIndex = 5 Or iIndex = 7 Then
-                            strInputEnable = 1
-                            strInputType = 1
+                            strInputEnable = ENABLE
+                            strInputType = INPUT4_DOOR_CONTACT
                             strInputDesc = "_" & cit0017
                         ElseIf (iIndex >= 9) And (iIndex <= 10) Then
-                            strInputEnable = 1
-                            strInputType = 2
+                            strInputEnable = ENABLE
+                            strInputType = INPUT4_EXIT
                             strInputDesc = "_" & cit0016
                         Else
-                            strInputEnable = 0
-                            strInputType = 0
+                            strInputEnable = DISABLE
+                            strInputType = INPUT4_NORMAL
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "4" Then
                         '8 Door 8 Reader
                         If iIndex = 1 Or iIndex = 3 Or iIndex = 5 Or iIndex = 7 Then
-                            strInputEnable = 1
-                            strInputType = 1
+                            strInputEnable = ENABLE
+                            strInputType = INPUT4_DOOR_CONTACT
                             strInputDesc = "_" & cit0017
                         Else
-                            strInputEnable = 0
-                            strInputType = 0
+                            strInputEnable = DISABLE
+                            strInputType = INPUT4_NORMAL
                             strInputDesc = ""
                         End If
                     End If
@@ -925,30 +925,30 @@ Partial Public Module DeviceInformationManagementFunctions
                     If strDoorControlType = "0" Then
                         '1 Door 2 Reader
                         If iIndex <= 4 Then
-                            strInputEnable = 1
-                            strInputType = IIf(iIndex Mod 2 = 0, 1, 2)
+                            strInputEnable = ENABLE
+                            strInputType = IIf(iIndex Mod 2 = 0, INPUT4_DOOR_CONTACT, INPUT4_EXIT)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "_" & cit0016)
                         Else
-                            strInputEnable = 0
-                            strInputType = 0
+                            strInputEnable = DISABLE
+                            strInputType = INPUT4_NORMAL
                             strInputDesc = ""
                         End If
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 2 Reader
                         If iIndex <= 4 Then
-                            strInputEnable = IIf(iIndex Mod 2 = 0, 1, 0)
-                            strInputType = IIf(iIndex Mod 2 = 0, 1, 0)
+                            strInputEnable = IIf(iIndex Mod 2 = 0, ENABLE, DISABLE)
+                            strInputType = IIf(iIndex Mod 2 = 0, INPUT4_DOOR_CONTACT, INPUT4_NORMAL)
                             strInputDesc = IIf(iIndex Mod 2 = 0, "_" & cit0017, "")
                         Else
-                            strInputEnable = 0
-                            strInputType = 0
+                            strInputEnable = DISABLE
+                            strInputType = INPUT4_NORMAL
                             strInputDesc = ""
                         End If
 
                     End If
                 Else
-                    strInputEnable = 0
-                    strInputType = 0
+                    strInputEnable = DISABLE
+                    strInputType = INPUT4_NORMAL
                     strInputDesc = ""
                 End If
 
@@ -976,8 +976,8 @@ Partial Public Module DeviceInformationManagementFunctions
                 End If
 
                 strSQL = strSQL & "N'" & strInputID & "',"
-                strSQL = strSQL & "N'" & 0 & "',"
-                strSQL = strSQL & "N'" & CStr(1) & "',"
+                strSQL = strSQL & "N'" & INPUT4 & "',"
+                strSQL = strSQL & "N'1',"
 
                 strSQL = strSQL & "N'" & strSqlDeviceName & "_" & cit0014 & "." & Right("00" & iIndex.ToString, 2) & strInputDesc & "',"
                 strSQL = strSQL & "N'" & strInputEnable & "',"
@@ -991,14 +991,14 @@ Partial Public Module DeviceInformationManagementFunctions
 
                 ' Under Option Strict Off the text is converted to a number for this comparison,
                 ' so "1" equals 1. InputNONC is 1 only for InputType 1 inputs.
-                If strInputType = 1 Then
-                    strSQL = strSQL & "N'" & 1 & "',"
+                If strInputType = INPUT4_DOOR_CONTACT Then
+                    strSQL = strSQL & "N'" & INPUT_TYPE_NC & "',"
                 Else
-                    strSQL = strSQL & "N'" & 0 & "',"
+                    strSQL = strSQL & "N'" & INPUT_TYPE_NO & "',"
                 End If
 
                 strSQL = strSQL & "N'0',"
-                strSQL = strSQL & "N'" & CStr(0) & "',"
+                strSQL = strSQL & "N'" & CStr(DISABLE) & "',"
 
                 ' Reset for each input, so any position not matched below stays unlinked.
                 strInputDoor = "0"
@@ -1105,9 +1105,9 @@ Partial Public Module DeviceInformationManagementFunctions
                 ' Column InputDoorContactOutput. The next values are InputDoorOpenAlarmEnable "0",
                 ' its delay "60", InputDoorForcedOpenAlarmEnable "0" and its delay "2".
                 strSQL = strSQL & "N'" & strInputDoor & "',"
-                strSQL = strSQL & "N'" & CStr(0) & "',"
+                strSQL = strSQL & "N'" & CStr(DISABLE) & "',"
                 strSQL = strSQL & "N'60',"
-                strSQL = strSQL & "N'" & 0 & "',"
+                strSQL = strSQL & "N'" & DISABLE & "',"
                 strSQL = strSQL & "N'2',"
                 strSQL = strSQL & "N'',"
                 strSQL = strSQL & "N'" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -1158,12 +1158,12 @@ Partial Public Module DeviceInformationManagementFunctions
                             strOutputOFFTime = lstFound(0).LcOupOffTime
                             strOutputOPCount = lstFound(0).LcOupOpCount
                         Else
-                            strOutputMode = CStr(3)
+                            strOutputMode = CStr(OUTPUT_OP_STAY)
                             strOutputONTime = "0"
                             strOutputOFFTime = "0"
                             strOutputOPCount = "0"
                         End If
-                        Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(1), _
+                        Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(EVENT_TYPE_4_STATUS_INPUT), _
                                                     strInputID, CStr(iEventNo), _
                                                     CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                     Next
@@ -1173,8 +1173,8 @@ Partial Public Module DeviceInformationManagementFunctions
                 ' lookup. "0" marks physical inputs here; the later block uses "1" for system
                 ' inputs.
                 For iLocalOutputID As Integer = 1 To giTotalOutputCount
-                    InsertEventLocalLinkOutput(strSystemWorkID, strDeviceID, CStr(0), _
-                                               strInputID, CStr(iLocalOutputID), CStr(3), "0", "0", "0")
+                    InsertEventLocalLinkOutput(strSystemWorkID, strDeviceID, CStr(INPUT4), _
+                                               strInputID, CStr(iLocalOutputID), CStr(OUTPUT_OP_STAY), "0", "0", "0")
                 Next
 
             Next
@@ -1200,12 +1200,12 @@ Partial Public Module DeviceInformationManagementFunctions
                 strSQL = strSQL & "N'" & CStr(iInputIndexOP) & "',"
                 ' InputStatusType, then InputOPType, both "1"; the physical input rows use "0" and
                 ' "1".
-                strSQL = strSQL & "N'" & CStr(1) & "',"
-                strSQL = strSQL & "N'" & CStr(1) & "',"
+                strSQL = strSQL & "N'" & CStr(INPUT2) & "',"
+                strSQL = strSQL & "N'1',"
 
                 ' No zero padding here: index 3 ends in ".3", not ".03".
                 strSQL = strSQL & "N'" & strSqlDeviceName & "-System " & cit0014 & "." & iIndex.ToString & "',"
-                strSQL = strSQL & "N'" & CStr(0) & "',"
+                strSQL = strSQL & "N'" & CStr(DISABLE) & "',"
                 strSQL = strSQL & "N'" & itm1003 & "',"
                 strSQL = strSQL & "N'" & itm1003 & "',"
 
@@ -1213,28 +1213,28 @@ Partial Public Module DeviceInformationManagementFunctions
                 ' past 4 would get 3, but the counts above never reach it.
                 Select Case iIndex
                     Case 1
-                        strInputType = CStr(3)
+                        strInputType = CStr(INPUT2_AC_FAILED)
                     Case 2
-                        strInputType = CStr(4)
+                        strInputType = CStr(INPUT2_LOW_BATTERY)
                     Case 3
-                        strInputType = CStr(5)
+                        strInputType = CStr(INPUT2_TAMPER)
                     Case 4
-                        strInputType = CStr(6)
+                        strInputType = CStr(INPUT2_FIRE)
                     Case Else
-                        strInputType = CStr(3)
+                        strInputType = CStr(INPUT2_AC_FAILED)
                 End Select
 
                 strSQL = strSQL & "N'" & strInputType & "',"
                 ' InputNONC, then InputTimeschedule, then six zeros for the contact-alarm,
                 ' contact-output, open-alarm and forced-open fields.
-                strSQL = strSQL & "N'" & CStr(0) & "',"
+                strSQL = strSQL & "N'" & CStr(INPUT_TYPE_NO) & "',"
                 strSQL = strSQL & "N'0',"
-                strSQL = strSQL & "N'" & CStr(0) & "',"
-                strSQL = strSQL & "N'" & CStr(0) & "',"
-                strSQL = strSQL & "N'" & CStr(0) & "',"
-                strSQL = strSQL & "N'" & CStr(0) & "',"
-                strSQL = strSQL & "N'" & CStr(0) & "',"
-                strSQL = strSQL & "N'" & CStr(0) & "',"
+                strSQL = strSQL & "N'" & CStr(DISABLE) & "',"
+                strSQL = strSQL & "N'0',"
+                strSQL = strSQL & "N'" & CStr(DISABLE) & "',"
+                strSQL = strSQL & "N'0',"
+                strSQL = strSQL & "N'" & CStr(DISABLE) & "',"
+                strSQL = strSQL & "N'0',"
 
                 strSQL = strSQL & "N'" & "" & "',"
                 strSQL = strSQL & "N'" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -1268,21 +1268,21 @@ Partial Public Module DeviceInformationManagementFunctions
                             strOutputOFFTime = lstFound(0).LcOupOffTime
                             strOutputOPCount = lstFound(0).LcOupOpCount
                         Else
-                            strOutputMode = CStr(3)
+                            strOutputMode = CStr(OUTPUT_OP_STAY)
                             strOutputONTime = "0"
                             strOutputOFFTime = "0"
                             strOutputOPCount = "0"
                         End If
 
-                        Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(2), _
+                        Call InsertEventLocalOutput(strSystemWorkID, strDeviceID, CStr(EVENT_TYPE_2_STATUS_INPUT), _
                                                     CStr(iInputIndexOP), CStr(iEventNo), _
                                                     CStr(iLocalOutputID), strOutputMode, strOutputONTime, strOutputOFFTime, strOutputOPCount)
                     Next
                 Next
 
                 For iLocalOutputID As Integer = 1 To giTotalOutputCount
-                    InsertEventLocalLinkOutput(strSystemWorkID, strDeviceID, CStr(1), _
-                                               CStr(iInputIndexOP), CStr(iLocalOutputID), CStr(3), "0", "0", "0")
+                    InsertEventLocalLinkOutput(strSystemWorkID, strDeviceID, CStr(INPUT2), _
+                                               CStr(iInputIndexOP), CStr(iLocalOutputID), CStr(OUTPUT_OP_STAY), "0", "0", "0")
                 Next
 
             Next
@@ -1301,52 +1301,52 @@ Partial Public Module DeviceInformationManagementFunctions
             ' There are giTotalOutputCount output rows: 2 for VC2M, 8 for the other models. Output IDs are iIndex. The enabled outputs are exactly
             ' the DoorRelay numbers from the door block, e.g. VC8 "3" enables 1, 2, 3, 5 and 7.
             For iIndex = 1 To giTotalOutputCount
-                strOutputEnable = CStr(0)
-                strOutputType = CStr(0)
+                strOutputEnable = CStr(DISABLE)
+                strOutputType = CStr(OUTPUT_NORMAL)
                 strOutputDesc = ""
 
                 If strDeviceType = "VC2M" Then
                     If strDoorControlType = "0" Then
-                        strOutputEnable = 1
-                        strOutputType = 1
+                        strOutputEnable = ENABLE
+                        strOutputType = OUTPUT_LOCK
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
 
                     ElseIf iIndex <= 1 Then
-                        strOutputEnable = 1
-                        strOutputType = 1
+                        strOutputEnable = ENABLE
+                        strOutputType = OUTPUT_LOCK
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                     Else
-                        strOutputEnable = 0
-                        strOutputType = 0
+                        strOutputEnable = DISABLE
+                        strOutputType = OUTPUT_NORMAL
                         strOutputDesc = ""
                     End If
 
                 ElseIf strDeviceType = "VC4" Then
                     If strDoorControlType = "0" Then
                         '1 Door 4 Reader 
-                        strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                        strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
+                        strOutputEnable = IIf(iIndex Mod 2 = 0, DISABLE, ENABLE)
+                        strOutputType = IIf(iIndex Mod 2 = 0, OUTPUT_NORMAL, OUTPUT_LOCK)
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
 
                     ElseIf strDoorControlType = "2" Then
                         '2 Door 4 Reader
                         If iIndex <= 6 Then
-                            strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                            strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
+                            strOutputEnable = IIf(iIndex Mod 2 = 0, DISABLE, ENABLE)
+                            strOutputType = IIf(iIndex Mod 2 = 0, OUTPUT_NORMAL, OUTPUT_LOCK)
                             strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                         Else
-                            strOutputEnable = 0
-                            strOutputType = 0
+                            strOutputEnable = DISABLE
+                            strOutputType = OUTPUT_NORMAL
                             strOutputDesc = ""
                         End If
                     ElseIf iIndex <= 4 Then
-                        strOutputEnable = 1
-                        strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                        strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
+                        strOutputEnable = ENABLE
+                        strOutputEnable = IIf(iIndex Mod 2 = 0, DISABLE, ENABLE)
+                        strOutputType = IIf(iIndex Mod 2 = 0, OUTPUT_NORMAL, OUTPUT_LOCK)
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                     Else
-                        strOutputEnable = 0
-                        strOutputType = 0
+                        strOutputEnable = DISABLE
+                        strOutputType = OUTPUT_NORMAL
                         strOutputDesc = ""
                     End If
 
@@ -1354,53 +1354,53 @@ Partial Public Module DeviceInformationManagementFunctions
                 ElseIf strDeviceType = "VC8" Then
                     If strDoorControlType = "0" Then
                         '1 Door 8 Reader
-                        strOutputEnable = 1
-                        strOutputType = 1
+                        strOutputEnable = ENABLE
+                        strOutputType = OUTPUT_LOCK
                         strOutputDesc = "_" & cit0018
 
                     ElseIf strDoorControlType = "1" Then
                         '2 Door 8 Reader
                         If iIndex <= 7 Then
-                            strOutputEnable = 1
-                            strOutputType = 1
+                            strOutputEnable = ENABLE
+                            strOutputType = OUTPUT_LOCK
                             strOutputDesc = "_" & cit0018
                         Else
-                            strOutputEnable = 0
-                            strOutputType = 0
+                            strOutputEnable = DISABLE
+                            strOutputType = OUTPUT_NORMAL
                             strOutputDesc = ""
                         End If
                     ElseIf strDoorControlType = "2" Then
                         '3 Door 8 Reader
                         If iIndex <= 4 Or iIndex = 5 Or iIndex = 7 Then
-                            strOutputEnable = 1
-                            strOutputType = 1
+                            strOutputEnable = ENABLE
+                            strOutputType = OUTPUT_LOCK
                             strOutputDesc = "_" & cit0018
                         Else
-                            strOutputEnable = 0
-                            strOutputType = 0
+                            strOutputEnable = DISABLE
+                            strOutputType = OUTPUT_NORMAL
                             strOutputDesc = ""
                         End If
                     ElseIf strDoorControlType = "3" Then
                         '4 Door 8 Reader
                         If iIndex <= 2 Or iIndex = 3 Or iIndex = 5 _
                             Or iIndex = 7 Then
-                            strOutputEnable = 1
-                            strOutputType = 1
+                            strOutputEnable = ENABLE
+                            strOutputType = OUTPUT_LOCK
                             strOutputDesc = "_" & cit0018
                         Else
-                            strOutputEnable = 0
-                            strOutputType = 0
+                            strOutputEnable = DISABLE
+                            strOutputType = OUTPUT_NORMAL
                             strOutputDesc = ""
                         End If
                     ElseIf strDoorControlType = "4" Then
                         '8 Door 8 Reader
                         If iIndex = 1 Or iIndex = 3 Or iIndex = 5 Or iIndex = 7 Then
-                            strOutputEnable = 1
-                            strOutputType = 1
+                            strOutputEnable = ENABLE
+                            strOutputType = OUTPUT_LOCK
                             strOutputDesc = "_" & cit0018
                         Else
-                            strOutputEnable = 0
-                            strOutputType = 0
+                            strOutputEnable = DISABLE
+                            strOutputType = OUTPUT_NORMAL
                             strOutputDesc = ""
                         End If
                     End If
@@ -1409,27 +1409,27 @@ Partial Public Module DeviceInformationManagementFunctions
                     If strDoorControlType = "0" Then
                         '1 Door 2 Reader
                         If iIndex <= 4 Then
-                            strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                            strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
+                            strOutputEnable = IIf(iIndex Mod 2 = 0, DISABLE, ENABLE)
+                            strOutputType = IIf(iIndex Mod 2 = 0, OUTPUT_NORMAL, OUTPUT_LOCK)
                             strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                         Else
-                            strOutputEnable = 0
-                            strOutputType = 0
+                            strOutputEnable = DISABLE
+                            strOutputType = OUTPUT_NORMAL
                             strOutputDesc = ""
                         End If
                     ElseIf iIndex <= 1 Then
-                        strOutputEnable = 1
-                        strOutputEnable = IIf(iIndex Mod 2 = 0, 0, 1)
-                        strOutputType = IIf(iIndex Mod 2 = 0, 0, 1)
+                        strOutputEnable = ENABLE
+                        strOutputEnable = IIf(iIndex Mod 2 = 0, DISABLE, ENABLE)
+                        strOutputType = IIf(iIndex Mod 2 = 0, OUTPUT_NORMAL, OUTPUT_LOCK)
                         strOutputDesc = IIf(iIndex Mod 2 = 0, "", "_" & cit0018)
                     Else
-                        strOutputEnable = 0
-                        strOutputType = 0
+                        strOutputEnable = DISABLE
+                        strOutputType = OUTPUT_NORMAL
                         strOutputDesc = ""
                     End If
                 Else
-                    strOutputEnable = 0
-                    strOutputType = 0
+                    strOutputEnable = DISABLE
+                    strOutputType = OUTPUT_NORMAL
                     strOutputDesc = ""
                 End If
 
