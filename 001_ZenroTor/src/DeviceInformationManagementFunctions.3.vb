@@ -20,7 +20,7 @@ Partial Public Module DeviceInformationManagementFunctions
     Public Sub InsertExpansionBoardDefaultData(ByVal pSystemWorkID As String, ByVal pDeviceID As String, ByVal pDeviceType As String, ByVal pDeviceName As String, ByVal pExpansionBoardUse As String, ByVal pDeviceNew As Boolean)
 
         Dim mSQLstatement As String = ""
-        Dim mExpBoardEnable, mExpBoardIndex, mExpBoardType As String
+        Dim mExpBoardIndex, mExpBoardType As String
         Dim mInputPortAllowedNum, mSystemInputAllowedNum, mOutputPortAllowedNum As Integer
         Dim mArrExpansionBoardUse As Array
         Dim mExpBoardCount, mInputCount, mOutputCount As Integer
@@ -50,49 +50,44 @@ Partial Public Module DeviceInformationManagementFunctions
             ' 1 and 16 outputs.
             Select Case mExpBoardCount
                 Case 0
-                    mExpBoardIndex = 0
                     mExpBoardType = 0
-                    mExpBoardEnable = mExpBoardCount
+                    mExpBoardIndex = mExpBoardCount
                     mExpBoardAddress = 1
                     ' Example for device Dev1 on slot 0: Dev1.<cit0020>(<cit0014>).0. Port names
                     ' append to this text.
-                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0014 & ")." & mExpBoardEnable
+                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0014 & ")." & mExpBoardIndex
                     mInputPortAllowedNum = 16
                     mSystemInputAllowedNum = 4
                     mOutputPortAllowedNum = 0
                 Case 1
-                    mExpBoardIndex = 0
                     mExpBoardType = 0
-                    mExpBoardEnable = mExpBoardCount
+                    mExpBoardIndex = mExpBoardCount
                     mExpBoardAddress = 2
-                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0014 & ")." & mExpBoardEnable
+                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0014 & ")." & mExpBoardIndex
                     mInputPortAllowedNum = 16
                     mSystemInputAllowedNum = 4
                     mOutputPortAllowedNum = 0
                 Case 2
-                    mExpBoardIndex = 1
                     mExpBoardType = 1
-                    mExpBoardEnable = mExpBoardCount - 2
+                    mExpBoardIndex = mExpBoardCount - 2
                     mExpBoardAddress = 4
-                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0015 & ")." & mExpBoardEnable
+                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0015 & ")." & mExpBoardIndex
                     mInputPortAllowedNum = 0
                     mSystemInputAllowedNum = 4
                     mOutputPortAllowedNum = 16
                 Case 3
-                    mExpBoardIndex = 1
                     mExpBoardType = 1
-                    mExpBoardEnable = mExpBoardCount - 2
+                    mExpBoardIndex = mExpBoardCount - 2
                     mExpBoardAddress = 8
-                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0015 & ")." & mExpBoardEnable
+                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0015 & ")." & mExpBoardIndex
                     mInputPortAllowedNum = 0
                     mSystemInputAllowedNum = 4
                     mOutputPortAllowedNum = 16
                 Case Else
-                    mExpBoardIndex = 0
                     mExpBoardType = 0
-                    mExpBoardEnable = mExpBoardCount
+                    mExpBoardIndex = mExpBoardCount
                     mExpBoardAddress = 1
-                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0014 & ")." & mExpBoardEnable
+                    mExpBoardNAME = pDeviceName & "." & cit0020 & "(" & cit0014 & ")." & mExpBoardIndex
                     mInputPortAllowedNum = 0
                     mSystemInputAllowedNum = 4
                     mOutputPortAllowedNum = 16
@@ -102,12 +97,11 @@ Partial Public Module DeviceInformationManagementFunctions
             '            Edit Expansion Board
             '****************************************
             mSQLstatement = "SELECT * FROM System_Device_ExpBoard"
-            ' A board is keyed by SystemWorkID, DeviceID, ExpBoardType and ExpBoardIndex. The
-            ' index value comes from mExpBoardEnable, not from the slot's enable character.
+            ' A board is keyed by SystemWorkID, DeviceID, ExpBoardType and ExpBoardIndex.
             mSQLstatement = mSQLstatement & " WHERE SystemWorkID = N'" & SqlText(pSystemWorkID) & "'"
             mSQLstatement = mSQLstatement & " AND DeviceID = N'" & SqlText(pDeviceID) & "'"
             mSQLstatement = mSQLstatement & " AND ExpBoardType = N'" & mExpBoardType & "'"
-            mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardEnable & "'"
+            mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardIndex & "'"
 
             drTemp = cmdExcuteReader(mSQLstatement)
 
@@ -128,7 +122,7 @@ Partial Public Module DeviceInformationManagementFunctions
                 mSQLstatement = mSQLstatement & " WHERE SystemWorkID = N'" & SqlText(pSystemWorkID) & "'"
                 mSQLstatement = mSQLstatement & " AND DeviceID = N'" & SqlText(pDeviceID) & "'"
                 mSQLstatement = mSQLstatement & " AND ExpBoardType = N'" & mExpBoardType & "'"
-                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardEnable & "'"
+                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardIndex & "'"
                 pResult = cmdExcuteNonQuery(mSQLstatement)
 
                 '----- Delete Expansion Board Input -----
@@ -136,7 +130,7 @@ Partial Public Module DeviceInformationManagementFunctions
                 mSQLstatement = mSQLstatement & " WHERE SystemWorkID = N'" & SqlText(pSystemWorkID) & "'"
                 mSQLstatement = mSQLstatement & " AND DeviceID = N'" & SqlText(pDeviceID) & "'"
                 mSQLstatement = mSQLstatement & " AND ExpBoardType = N'" & mExpBoardType & "'"
-                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardEnable & "'"
+                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardIndex & "'"
                 pResult = cmdExcuteNonQuery(mSQLstatement)
 
                 '----- Delete Expansion Board Output -----
@@ -144,7 +138,7 @@ Partial Public Module DeviceInformationManagementFunctions
                 mSQLstatement = mSQLstatement & " WHERE SystemWorkID = N'" & SqlText(pSystemWorkID) & "'"
                 mSQLstatement = mSQLstatement & " AND DeviceID = N'" & SqlText(pDeviceID) & "'"
                 mSQLstatement = mSQLstatement & " AND ExpBoardType = N'" & mExpBoardType & "'"
-                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardEnable & "'"
+                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardIndex & "'"
                 pResult = cmdExcuteNonQuery(mSQLstatement)
 
                 '----- Insert Expansion Board -----
@@ -153,7 +147,7 @@ Partial Public Module DeviceInformationManagementFunctions
                 mSQLstatement = mSQLstatement & "N'" & SqlText(pSystemWorkID) & "',"
                 mSQLstatement = mSQLstatement & "N'" & SqlText(pDeviceID) & "',"
                 mSQLstatement = mSQLstatement & "N'" & mExpBoardType & "',"
-                mSQLstatement = mSQLstatement & "N'" & mExpBoardEnable & "',"
+                mSQLstatement = mSQLstatement & "N'" & mExpBoardIndex & "',"
                 mSQLstatement = mSQLstatement & "N'" & mExpBoardAddress & "',"
                 ' A new board always starts at baud rate 57600, with versions 00.00.0 and an empty
                 ' memo.
@@ -184,13 +178,10 @@ Partial Public Module DeviceInformationManagementFunctions
                         mSQLstatement = mSQLstatement & " VALUES("
                         mSQLstatement = mSQLstatement & "N'" & SqlText(pSystemWorkID) & "',"
                         mSQLstatement = mSQLstatement & "N'" & SqlText(pDeviceID) & "',"
-                        ' The ExpBoardType column takes mExpBoardIndex, which equals mExpBoardType
-                        ' for every slot. ExpBoardIndex takes mExpBoardEnable, the same as in the
-                        ' board row.
+                        mSQLstatement = mSQLstatement & "N'" & mExpBoardType & "',"
                         mSQLstatement = mSQLstatement & "N'" & mExpBoardIndex & "',"
-                        mSQLstatement = mSQLstatement & "N'" & mExpBoardEnable & "',"
                         mSQLstatement = mSQLstatement & "N'" & mInputCount & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 10 & "',"
+                        mSQLstatement = mSQLstatement & "N'" & INPUT4_EXP & "',"
                         mSQLstatement = mSQLstatement & "N'" & 1 & "',"
                         ' The suffix is two digits: input 1 gives ".01" and input 16 gives ".16".
                         ' A value above 99 would keep only its last two digits, so 100 gives
@@ -199,13 +190,13 @@ Partial Public Module DeviceInformationManagementFunctions
                         mSQLstatement = mSQLstatement & "N'" & SqlText(itm1003) & "',"
                         mSQLstatement = mSQLstatement & "N'" & SqlText(itm1003) & "',"
                         mSQLstatement = mSQLstatement & "N'" & "0" & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 0 & "',"
+                        mSQLstatement = mSQLstatement & "N'" & INPUT_TYPE_NO & "',"
                         mSQLstatement = mSQLstatement & "N'" & "0" & "',"
+                        mSQLstatement = mSQLstatement & "N'" & DISABLE & "',"
                         mSQLstatement = mSQLstatement & "N'" & 0 & "',"
+                        mSQLstatement = mSQLstatement & "N'" & DISABLE & "',"
                         mSQLstatement = mSQLstatement & "N'" & 0 & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 0 & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 0 & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 0 & "',"
+                        mSQLstatement = mSQLstatement & "N'" & DISABLE & "',"
                         mSQLstatement = mSQLstatement & "N'" & 0 & "',"
                         mSQLstatement = mSQLstatement & "N'" & "" & "',"
                         mSQLstatement = mSQLstatement & "N'" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -229,29 +220,29 @@ Partial Public Module DeviceInformationManagementFunctions
                         mSQLstatement = mSQLstatement & " VALUES("
                         mSQLstatement = mSQLstatement & "N'" & SqlText(pSystemWorkID) & "',"
                         mSQLstatement = mSQLstatement & "N'" & SqlText(pDeviceID) & "',"
+                        mSQLstatement = mSQLstatement & "N'" & mExpBoardType & "',"
                         mSQLstatement = mSQLstatement & "N'" & mExpBoardIndex & "',"
-                        mSQLstatement = mSQLstatement & "N'" & mExpBoardEnable & "',"
                         mSQLstatement = mSQLstatement & "N'" & mInputCount & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 20 & "',"
+                        mSQLstatement = mSQLstatement & "N'" & INPUT2_EXP & "',"
                         mSQLstatement = mSQLstatement & "N'" & 1 & "',"
                         ' System inputs 1 to 4 get InputType 3, 4, 5 and 6 and names from itm0034
                         ' to itm0037. Case Else covers a count above 4 by repeating the first
                         ' kind.
                         Select Case mLoopCount
                             Case 0
-                                mSystemInputType = 3
+                                mSystemInputType = INPUT2_AC_FAILED
                                 mSystemInputName = itm0034
                             Case 1
-                                mSystemInputType = 4
+                                mSystemInputType = INPUT2_LOW_BATTERY
                                 mSystemInputName = itm0035
                             Case 2
-                                mSystemInputType = 5
+                                mSystemInputType = INPUT2_TAMPER
                                 mSystemInputName = itm0036
                             Case 3
-                                mSystemInputType = 6
+                                mSystemInputType = INPUT2_FIRE
                                 mSystemInputName = itm0037
                             Case Else
-                                mSystemInputType = 3
+                                mSystemInputType = INPUT2_AC_FAILED
                                 mSystemInputName = itm0034
                         End Select
                         ' Example: the second system input is named "<board name>-System
@@ -260,13 +251,13 @@ Partial Public Module DeviceInformationManagementFunctions
                         mSQLstatement = mSQLstatement & "N'" & SqlText(itm1003) & "',"
                         mSQLstatement = mSQLstatement & "N'" & SqlText(itm1003) & "',"
                         mSQLstatement = mSQLstatement & "N'" & mSystemInputType & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 0 & "',"
+                        mSQLstatement = mSQLstatement & "N'" & INPUT_TYPE_NO & "',"
                         mSQLstatement = mSQLstatement & "N'" & "0" & "',"
+                        mSQLstatement = mSQLstatement & "N'" & DISABLE & "',"
                         mSQLstatement = mSQLstatement & "N'" & 0 & "',"
+                        mSQLstatement = mSQLstatement & "N'" & DISABLE & "',"
                         mSQLstatement = mSQLstatement & "N'" & 0 & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 0 & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 0 & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 0 & "',"
+                        mSQLstatement = mSQLstatement & "N'" & DISABLE & "',"
                         mSQLstatement = mSQLstatement & "N'" & 0 & "',"
                         mSQLstatement = mSQLstatement & "N'" & "" & "',"
                         mSQLstatement = mSQLstatement & "N'" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -289,13 +280,13 @@ Partial Public Module DeviceInformationManagementFunctions
                         mSQLstatement = mSQLstatement & " VALUES("
                         mSQLstatement = mSQLstatement & "N'" & SqlText(pSystemWorkID) & "',"
                         mSQLstatement = mSQLstatement & "N'" & SqlText(pDeviceID) & "',"
+                        mSQLstatement = mSQLstatement & "N'" & mExpBoardType & "',"
                         mSQLstatement = mSQLstatement & "N'" & mExpBoardIndex & "',"
-                        mSQLstatement = mSQLstatement & "N'" & mExpBoardEnable & "',"
                         mSQLstatement = mSQLstatement & "N'" & mOutputCount & "',"
                         mSQLstatement = mSQLstatement & "N'" & SqlText(mExpBoardNAME & "-" & cit0015 & "." & Right("00" & mOutputCount.ToString(), 2)) & "',"
                         mSQLstatement = mSQLstatement & "N'" & SqlText(itm1003) & "',"
                         mSQLstatement = mSQLstatement & "N'" & SqlText(itm1003) & "',"
-                        mSQLstatement = mSQLstatement & "N'" & 0 & "',"
+                        mSQLstatement = mSQLstatement & "N'" & OUTPUT_NORMAL & "',"
                         mSQLstatement = mSQLstatement & "N'" & "0" & "',"
                         mSQLstatement = mSQLstatement & "N'" & "" & "',"
                         mSQLstatement = mSQLstatement & "N'" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -318,7 +309,7 @@ Partial Public Module DeviceInformationManagementFunctions
                 mSQLstatement = mSQLstatement & " WHERE SystemWorkID = N'" & SqlText(pSystemWorkID) & "'"
                 mSQLstatement = mSQLstatement & " AND DeviceID = N'" & SqlText(pDeviceID) & "'"
                 mSQLstatement = mSQLstatement & " AND ExpBoardType = N'" & mExpBoardType & "'"
-                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardEnable & "'"
+                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardIndex & "'"
                 pResult = cmdExcuteNonQuery(mSQLstatement)
 
                 '----- Update Expansion Board Input -----
@@ -327,7 +318,7 @@ Partial Public Module DeviceInformationManagementFunctions
                 mSQLstatement = mSQLstatement & " WHERE SystemWorkID = N'" & SqlText(pSystemWorkID) & "'"
                 mSQLstatement = mSQLstatement & " AND DeviceID = N'" & SqlText(pDeviceID) & "'"
                 mSQLstatement = mSQLstatement & " AND ExpBoardType = N'" & mExpBoardType & "'"
-                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardEnable & "'"
+                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardIndex & "'"
                 pResult = cmdExcuteNonQuery(mSQLstatement)
 
                 '----- Update Expansion Board Output -----
@@ -336,7 +327,7 @@ Partial Public Module DeviceInformationManagementFunctions
                 mSQLstatement = mSQLstatement & " WHERE SystemWorkID = N'" & SqlText(pSystemWorkID) & "'"
                 mSQLstatement = mSQLstatement & " AND DeviceID = N'" & SqlText(pDeviceID) & "'"
                 mSQLstatement = mSQLstatement & " AND ExpBoardType = N'" & mExpBoardType & "'"
-                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardEnable & "'"
+                mSQLstatement = mSQLstatement & " AND ExpBoardIndex = N'" & mExpBoardIndex & "'"
                 pResult = cmdExcuteNonQuery(mSQLstatement)
             End If
         Next 'mExpBoardCount
