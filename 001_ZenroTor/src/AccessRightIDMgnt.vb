@@ -4,7 +4,7 @@ Imports System.Security.Cryptography
 Module AccessRightIDMgnt
 	''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 	Public Sub CheckAccessRightMaster_ID_ALL()
-		Dim strAccessRightID As String
+		Dim strAccessRightName As String
 		Dim ds As DataSet
 		Dim dtb As DataTable
 		Dim drw As DataRow
@@ -14,7 +14,7 @@ Module AccessRightIDMgnt
 
 		ds = New DataSet
 		dtb = New DataTable
-		strAccessRightID = "ALL"
+		strAccessRightName = "ALL"
 
 		Xmlpath = Application.StartupPath & "/" & Common.gLanguage
 		ds = XmlHelper.ReadXMLFile(Xmlpath)
@@ -24,7 +24,7 @@ Module AccessRightIDMgnt
 				If (dtb.TableName = "CommonItem") Then
 					' Every row of every CommonItem table overwrites the name, so the last one
 					' wins; with no such table the name stays "ALL".
-					strAccessRightID = drw("All").ToString.Trim		' ID
+					strAccessRightName = drw("All").ToString.Trim
 				End If
 			Next
 		Next
@@ -42,7 +42,7 @@ Module AccessRightIDMgnt
 			insertCmmd += " (AccessRightID, AccessRightName, AccessRightMemo, LastUpdateDateTime, LastUpdateLoginID, LastUpdateIP)"
 			insertCmmd += " VALUES("
 			insertCmmd += "N'" + "000" + "',"							' 00. AccessRightID
-			insertCmmd += "N'" + SqlText(strAccessRightID) + "',"				' 01. AccessRightName
+			insertCmmd += "N'" + SqlText(strAccessRightName) + "',"				' 01. AccessRightName
 			insertCmmd += "N'" + "" + "',"								' 02. AccessRightMemo
 			' Local time, written as text, for example 2000-01-31 13:05:09.
 			insertCmmd += "N'" + Format(Now, "yyyy-MM-dd HH:mm:ss") + "',"	' 03. LastUpdateDateTime

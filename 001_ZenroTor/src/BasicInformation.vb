@@ -813,7 +813,7 @@ Public Class BasicInformation
     Private Function CheckMaxID(ByVal strType As Integer) As Long
         ' CheckMaxID Procedure Start
         Dim strPopulate As String = ""
-        Dim msgOut As Object
+        Dim objMaxID As Object
 
         Select Case strType
             Case TYPE_Company
@@ -828,12 +828,12 @@ Public Class BasicInformation
                 strPopulate = "SELECT MAX(FloorID) FROM Data_AreaFloor"
         End Select
 
-        msgOut = cmdExcuteScalar(strPopulate)
+        objMaxID = cmdExcuteScalar(strPopulate)
         ' MAX over an empty table returns NULL. That case counts as 0, so the first ID becomes 1.
-        If IsDBNull(msgOut) Then
+        If IsDBNull(objMaxID) Then
             CheckMaxID = 0
         Else
-            CheckMaxID = CLng(msgOut.ToString())
+            CheckMaxID = CLng(objMaxID.ToString())
         End If
         ' CheckMaxID Procedure End
     End Function

@@ -129,7 +129,7 @@ Public Module CardHolderCommonFunctions
             Dim tPersonID As String = ""
             Dim tIDIndex As String = ""
             Dim tProccessCardNo As String = ""
-            Dim tDefaultAGID As String = ""
+            Dim tIndiAccessRightUse As String = ""
 
             Dim tDataReaderCount As OleDbDataReader
             tDataReaderCount = DatabaseHelper.cmdExcuteReader(tSelectCountQuery)
@@ -157,14 +157,14 @@ Public Module CardHolderCommonFunctions
                             " AND PacketData2 = N'" & ToSqlText(tDataReader("IDRF").ToString) & "'"
                     DatabaseHelper.cmdExcuteNonQuery(tSQL)
 
-                    tDefaultAGID = tDataReader("IndiAccessRightUse").ToString
+                    tIndiAccessRightUse = tDataReader("IndiAccessRightUse").ToString
                     tPersonID = tDataReader("PersonID").ToString
                     tIDIndex = tDataReader("IDIndex").ToString
                     tProccessCardNo = tDataReader("IDRF").ToString
 
                     ' Any IDRFUSE value other than "1" queues removal on every enabled device.
                     If tDataReader("IDRFUSE").ToString = "1" Then
-                        If tDefaultAGID = "0" Or tDefaultAGID = "" Then
+                        If tIndiAccessRightUse = "0" Or tIndiAccessRightUse = "" Then
                             AGID(0) = tDataReader("IDAccessRightID1").ToString
                             AGID(1) = tDataReader("IDAccessRightID2").ToString
                             AGID(2) = tDataReader("IDAccessRightID3").ToString

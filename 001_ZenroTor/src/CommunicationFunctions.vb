@@ -438,14 +438,14 @@ Public Module CommunicationFunctions
         ' This is the fallback when the language file has no SetupFormItem row. Otherwise itm2021
         ' from the last such row replaces it.
         Dim DefaultFingerprint As String = "AC4000/5000"
-        Dim strOutletInfoPath As String = ""
+        Dim XmlPath As String = ""
         Dim dsData As DataSet = New DataSet
         Dim dtData As DataTable = New DataTable
         Dim RowCount As Integer = 0
         Dim strSQL As String = ""
 
-        strOutletInfoPath = Application.StartupPath & "/" & gLanguage
-        dsData = ReadXMLFile(strOutletInfoPath)
+        XmlPath = Application.StartupPath & "/" & gLanguage
+        dsData = ReadXMLFile(XmlPath)
 
         For Each dtData In dsData.Tables
             For Each drData As DataRow In dtData.Rows

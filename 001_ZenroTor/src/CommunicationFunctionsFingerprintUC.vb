@@ -111,8 +111,8 @@ Public Module CommunicationFunctionsFingerprintUC
         ' throws.
         Dim CommStartInfo As New System.Diagnostics.ProcessStartInfo(Application.StartupPath + "\ZENMELINFingerprintSVR_UC.exe")
         CommStartInfo.WindowStyle = ProcessWindowStyle.Hidden
-        Dim display As System.Diagnostics.Process = System.Diagnostics.Process.Start(CommStartInfo)
-        If display IsNot Nothing Then display.Dispose()
+        Dim started As System.Diagnostics.Process = System.Diagnostics.Process.Start(CommStartInfo)
+        If started IsNot Nothing Then started.Dispose()
     End Sub
     '==============================================================================
     ' DeviceStatus
@@ -137,7 +137,7 @@ Public Module CommunicationFunctionsFingerprintUC
         Dim dr As OleDbDataReader
         Dim strDML As String = ""
         Dim strReaderName As String
-        Dim IsCall As Boolean = False
+        Dim isExistFingerprint As Boolean = False
         Cursor.Current = Cursors.WaitCursor
 
         ' Stops any running server first, so that a start below leaves only one instance.
@@ -151,12 +151,12 @@ Public Module CommunicationFunctionsFingerprintUC
         ' start the server.
         While dr.Read()
             strReaderName = dr("ReaderName").ToString
-            IsCall = True
+            isExistFingerprint = True
         End While
         dr.Close()
 
         ' With no enabled reader, the server stays stopped.
-        If (IsCall = True) Then
+        If (isExistFingerprint = True) Then
             CallCommModule_FingerprintUC()
         Else
             KillCommModule_FingerprintUC()

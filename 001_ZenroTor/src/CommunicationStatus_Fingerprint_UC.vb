@@ -473,7 +473,7 @@ Public Class CommunicationStatus_Fingerprint_UC
         Me.Close()
     End Sub
 
-    Private Sub grdInfoList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grdCommStatus.Click
+    Private Sub grdCommStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grdCommStatus.Click
 
     End Sub
 

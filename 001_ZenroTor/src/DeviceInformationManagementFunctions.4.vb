@@ -7,7 +7,7 @@ Partial Public Module DeviceInformationManagementFunctions
       '=======================================
       Dim strSQL As String
 
-      Dim daOutputReader As OleDbDataReader
+      Dim drOutputReader As OleDbDataReader
       Dim intRetVal As Integer
       Dim strRetSystemWorkID As String = "" 'SYSTEM TEMP ID
       Dim strRetGlobalDeviceID As String = ""
@@ -18,13 +18,13 @@ Partial Public Module DeviceInformationManagementFunctions
 
       intRetVal = 0
 
-      daOutputReader = DatabaseHelper.cmdExcuteReader("SELECT * FROM System_Device_Output WHERE OutputName = ?", paOutputName)
-      If Not daOutputReader Is Nothing Then
+      drOutputReader = DatabaseHelper.cmdExcuteReader("SELECT * FROM System_Device_Output WHERE OutputName = ?", paOutputName)
+      If Not drOutputReader Is Nothing Then
 
-         While daOutputReader.Read = True
-            strRetSystemWorkID = Trim(daOutputReader.Item("SystemWorkID").ToString)
-            strRetGlobalDeviceID = CStr(CInt(Trim(daOutputReader.Item("DeviceID").ToString)))
-            strRetGlobalOutputID = CStr(CInt(Trim(daOutputReader.Item("OutputID").ToString)))
+         While drOutputReader.Read = True
+            strRetSystemWorkID = Trim(drOutputReader.Item("SystemWorkID").ToString)
+            strRetGlobalDeviceID = CStr(CInt(Trim(drOutputReader.Item("DeviceID").ToString)))
+            strRetGlobalOutputID = CStr(CInt(Trim(drOutputReader.Item("OutputID").ToString)))
 
             strSQL = "DELETE FROM System_Device_Event_Input_Global_Link_Output_Time"
             strSQL &= " WHERE SystemWorkID = ?"
@@ -38,7 +38,7 @@ Partial Public Module DeviceInformationManagementFunctions
 
          End While
 
-         daOutputReader.Close()
+         drOutputReader.Close()
 
       End If
 

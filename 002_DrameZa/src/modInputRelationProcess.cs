@@ -105,9 +105,9 @@ namespace DrameZa
             string pOUTPUTID,
             string pInputRelationOPTime,
             string pOutputMode,
-            string pIOutputONTime,
-            string pIOutputOFFTime,
-            string pIOutputOPCount)
+            string pOutputONTime,
+            string pOutputOFFTime,
+            string pOutputOPCount)
         {
 
             // The first IPv4 address of this host is sent as the source; it stays empty when the
@@ -181,9 +181,9 @@ namespace DrameZa
                     "OPC0",
                     pOUTPUTID,
                     pOutputMode,
-                    pIOutputONTime,
-                    pIOutputOFFTime,
-                    pIOutputOPCount,
+                    pOutputONTime,
+                    pOutputOFFTime,
+                    pOutputOPCount,
                     "",
                     "SW");
             }
