@@ -71,7 +71,6 @@ Public Class BasicInformation
         Dim strLanguageFilePath As String = ""
         Dim myDS As New DataSet
         Dim myDT As New DataTable
-        Dim intColumnCount As Integer = 0
 
         ' The file is looked up next to the executable. gLanguage is a file name relative to that
         ' folder.

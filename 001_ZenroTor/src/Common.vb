@@ -389,9 +389,7 @@ Public Module Common
         For Each addr In ipEntry.AddressList
             ' Brower each ip address
             If addr.AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork Then
-                Dim ipv4Str As String
-                ipv4Str = addr.ToString
-                strIpAddress = ipv4Str
+                strIpAddress = addr.ToString
                 Exit For
             End If
         Next
@@ -422,8 +420,6 @@ Public Module Common
     End Function
 
     Public Function EncryptString(ByVal paString As String) As String
-        Dim str As String = ""
-
         Crypto.EncryptionAlgorithm = mEnc_alg
         Dim encstr As String = ""
         Crypto.Encoding = Crypto.EncodingType.BASE_64
@@ -433,13 +429,10 @@ Public Module Common
         End If
         Crypto.Clear()
 
-        str = encstr
-        Return str
+        Return encstr
     End Function
 
     Public Function DecryptString(ByVal paEncString As String) As String
-        Dim str As String = ""
-
         Crypto.EncryptionAlgorithm = mEnc_alg
         Dim decstr As String = ""
         Crypto.Encoding = Crypto.EncodingType.BASE_64
@@ -451,8 +444,7 @@ Public Module Common
             decstr = ""
         End If
         Crypto.Clear()
-        str = decstr
 
-        Return str
+        Return decstr
     End Function
 End Module

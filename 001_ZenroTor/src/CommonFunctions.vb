@@ -12,7 +12,6 @@ Public Module CommonFunctions
         Dim StrPathFile As String = ""
         Dim m_dsfile As New DataSet
         Dim m_dtTable As New DataTable
-        Dim intCount As Integer = 0
         Dim dsTblName As String
 
         StrPathFile = Application.StartupPath + "/" + strLanguageFile
@@ -269,7 +268,6 @@ Public Module CommonFunctions
 #End Region
 #Region "CheckLogin"
     Public Function CheckLogin(ByVal paLoginID As String, ByVal paLoginPassword As String) As Boolean
-        Dim strLoginPassword As String
         Dim objectReadLogin As Object
         Dim StrPathFile As String = ""
         Dim m_dsfile As New DataSet

@@ -441,7 +441,6 @@ Public Module CommunicationFunctions
         Dim XmlPath As String = ""
         Dim dsData As DataSet = New DataSet
         Dim dtData As DataTable = New DataTable
-        Dim RowCount As Integer = 0
         Dim strSQL As String = ""
 
         XmlPath = Application.StartupPath & "/" & gLanguage

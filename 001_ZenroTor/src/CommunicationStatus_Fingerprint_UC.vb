@@ -159,7 +159,6 @@ Public Class CommunicationStatus_Fingerprint_UC
         Dim strFile As String = ""
         Dim dsXml As New DataSet
         Dim dtXml As New DataTable
-        Dim i As Integer = 0
 
         ' The file is looked up next to the executable.
         strFile = Application.StartupPath & "/" & strLanguageFile
@@ -833,7 +832,6 @@ Public Class CommunicationStatus_Fingerprint_UC
             teFailedCount.ForeColor = Color.Red
         End If
 
-        Dim intOldProgress As Integer = ProgressBarControl.Position
         ' Failed packets count as processed for the bar. For example, 10 packets with 6 SC and 2
         ' SE put the bar at 8 of 10, shown as 80%.
         ProgressBarControl.Position = intCompletedCount + intFailedCount

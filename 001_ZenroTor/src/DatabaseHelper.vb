@@ -31,7 +31,7 @@ Public Module DatabaseHelper
             Try
                 If fMessage Is Nothing Then
                     fMessage = New UserMessageForm
-                    fMessage.MemoMessage.Text = ex.Message.ToString & vbNewLine & vbNewLine & ex.ToString
+                    fMessage.MemoMessage.Text = ex.Message & vbNewLine & vbNewLine & ex.ToString
                     fMessage.MemoMessage.ForeColor = Color.OrangeRed
                     fMessage.Show()
                     fMessage.Focus()
@@ -40,7 +40,7 @@ Public Module DatabaseHelper
                 End If
                 ' Runs even when the window already exists, so it shows the latest connection
                 ' error.
-                fMessage.MemoMessage.Text = ex.Message.ToString & vbNewLine & vbNewLine & ex.ToString
+                fMessage.MemoMessage.Text = ex.Message & vbNewLine & vbNewLine & ex.ToString
             Catch
             End Try
         End Try
@@ -102,7 +102,7 @@ Public Module DatabaseHelper
             ' The caller gets Nothing either way.
             If fMessage Is Nothing Then
                 fMessage = New UserMessageForm
-                fMessage.MemoMessage.Text = ex.Message.ToString & vbNewLine & vbNewLine & ex.ToString
+                fMessage.MemoMessage.Text = ex.Message & vbNewLine & vbNewLine & ex.ToString
                 fMessage.MemoMessage.ForeColor = Color.Red
                 fMessage.Show()
                 fMessage.Focus()
@@ -135,7 +135,7 @@ Public Module DatabaseHelper
         Catch ex As Exception
             If fMessage Is Nothing Then
                 fMessage = New UserMessageForm
-                fMessage.MemoMessage.Text = ex.Message.ToString & vbNewLine & vbNewLine & ex.ToString
+                fMessage.MemoMessage.Text = ex.Message & vbNewLine & vbNewLine & ex.ToString
                 fMessage.MemoMessage.ForeColor = Color.Red
                 fMessage.Show()
                 fMessage.Focus()
@@ -169,7 +169,7 @@ Public Module DatabaseHelper
         Catch ex As Exception
             If fMessage Is Nothing Then
                 fMessage = New UserMessageForm
-                fMessage.MemoMessage.Text = ex.Message.ToString & vbNewLine & vbNewLine & ex.ToString
+                fMessage.MemoMessage.Text = ex.Message & vbNewLine & vbNewLine & ex.ToString
                 fMessage.MemoMessage.ForeColor = Color.Red
                 fMessage.Show()
                 fMessage.Focus()
@@ -194,10 +194,8 @@ Public Module DatabaseHelper
 
         commandSQL = New OleDbCommand(strSQL, gDatabaseConnection)
         Try
-            Dim oResult As New Object
             ' Nothing here means either no rows or an error.
-            oResult = commandSQL.ExecuteScalar
-            Return oResult
+            Return commandSQL.ExecuteScalar
         Catch ex As Exception
             Return Nothing
         End Try
@@ -221,7 +219,8 @@ Public Module DatabaseHelper
             commandSQL.Parameters.AddWithValue("?", If(oValue, ""))
         Next
         Try
-            ' 600 seconds, ten minutes. The other helpers keep the provider default.
+            ' 600 seconds, ten minutes, as in cmdExcuteNonQueryWithoutErrorMsg; the readers keep the
+            ' provider default.
             commandSQL.CommandTimeout = 600
             Return commandSQL.ExecuteNonQuery()
         Catch ex As DBConcurrencyException
@@ -229,7 +228,7 @@ Public Module DatabaseHelper
         Catch ex As Exception
             If fMessage Is Nothing Then
                 fMessage = New UserMessageForm
-                fMessage.MemoMessage.Text = ex.Message.ToString & vbNewLine & vbNewLine & ex.ToString & vbNewLine & "Query: " & strSQL
+                fMessage.MemoMessage.Text = ex.Message & vbNewLine & vbNewLine & ex.ToString & vbNewLine & "Query: " & strSQL
                 fMessage.Show()
                 fMessage.Focus()
                 Application.DoEvents()
@@ -239,7 +238,7 @@ Public Module DatabaseHelper
                 Application.DoEvents()
             End If
             ' Runs even when the window already exists, so it shows the latest error.
-            fMessage.MemoMessage.Text = ex.Message.ToString & vbNewLine & vbNewLine & ex.ToString & vbNewLine & "Query: " & strSQL
+            fMessage.MemoMessage.Text = ex.Message & vbNewLine & vbNewLine & ex.ToString & vbNewLine & "Query: " & strSQL
         End Try
     End Function
 
@@ -272,9 +271,6 @@ Public Module DatabaseHelper
     ''' Returns the text unchanged; queries reach the provider exactly as passed in.
     ''' </summary>
     Private Function CheckApostropheOfQuery(ByVal strSQL As String) As String
-        Dim strReturn As String
-        strReturn = strSQL
-
-        Return strReturn
+        Return strSQL
     End Function
 End Module

@@ -8,7 +8,6 @@ Partial Public Module DeviceInformationManagementFunctions
       Dim strSQL As String
 
       Dim drOutputReader As OleDbDataReader
-      Dim intRetVal As Integer
       Dim strRetSystemWorkID As String = "" 'SYSTEM TEMP ID
       Dim strRetGlobalDeviceID As String = ""
       Dim strRetGlobalOutputID As String = "" 'OUTPUT ID
@@ -16,7 +15,6 @@ Partial Public Module DeviceInformationManagementFunctions
       strRetGlobalDeviceID = ""
       strRetGlobalOutputID = ""
 
-      intRetVal = 0
 
       drOutputReader = DatabaseHelper.cmdExcuteReader("SELECT * FROM System_Device_Output WHERE OutputName = ?", paOutputName)
       If Not drOutputReader Is Nothing Then

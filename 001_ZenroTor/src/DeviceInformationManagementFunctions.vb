@@ -72,7 +72,6 @@ Partial Public Module DeviceInformationManagementFunctions
         Dim strLanguage As String = ""
         Dim dt As New DataSet
         Dim tbl As New DataTable
-        Dim rowNum As Integer = 0
 
         strLanguage = Application.StartupPath & "/" & strLanguageFile
         dt = XmlHelper.ReadXMLFile(strLanguage)

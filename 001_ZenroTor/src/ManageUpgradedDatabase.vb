@@ -29,7 +29,6 @@ Module ManageUpgradedDatabase
         Dim strLanguageFileFullPath As String = ""
         Dim oDs As DataSet = New DataSet
         Dim oDatatableParent As DataTable = New DataTable
-        Dim intIndex As Integer = 0
 
         ' The file must sit beside the executable. Windows accepts the forward slash as a path
         ' separator.
@@ -67,7 +66,6 @@ Module ManageUpgradedDatabase
     Public Sub UpgradeDatabase()
         Dim oCmd As OleDb.OleDbCommand
         Dim strQuery As String = ""
-        Dim strPreviousQuery As String = ""
         Dim objAppVer As Object
         Dim strAppVer As String
 
@@ -2425,6 +2423,6 @@ Module ManageUpgradedDatabase
                 oCmd.ExecuteNonQuery()
             Catch
             End Try
-        End Using  'waitForm
+        End Using  'formWait
     End Sub
 End Module

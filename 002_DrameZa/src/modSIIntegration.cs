@@ -66,7 +66,7 @@ namespace DrameZa
             }
             catch (Exception ex)
             {
-                global::DrameZa.My.MyProject.Forms.DrameZa.lbCopyRight.Text = ex.Message.ToString() + "\r\n\r\n" + ex.ToString() + "\r\n" + "Query: " + strSQL;
+                global::DrameZa.My.MyProject.Forms.DrameZa.lbCopyRight.Text = ex.Message + "\r\n\r\n" + ex.ToString() + "\r\n" + "Query: " + strSQL;
             }
         }
 
