@@ -18,8 +18,8 @@ namespace DrameZa
 
             // Unhandled entries are those where Confirmed is 0 or null; rows get marked 1 only
             // after their door commands are queued.
-            strSQL = ("SELECT * FROM " + "Fire_Alarm_Relation_Device_Log");
-            strSQL = (strSQL + " WHERE Confirmed = 0" + " OR Confirmed is null");
+            strSQL = "SELECT * FROM Fire_Alarm_Relation_Device_Log";
+            strSQL = strSQL + " WHERE Confirmed = 0 OR Confirmed is null";
 
             DatabaseHelper.ConnectDatabase();
 
@@ -54,9 +54,9 @@ namespace DrameZa
 
             //Select Groups LInking the Fire Alarm
             strSQL = "SELECT Fire_Alarm_Door_Group_List.FireAlarmCode, Fire_Alarm_Door_Group_List.SystemWorkID, Fire_Alarm_Door_Group_List.DeviceID, Fire_Alarm_Door_Group_List.OutputID, System_Device.DeviceIP";
-            strSQL = (strSQL + " FROM System_Device INNER JOIN");
-            strSQL = (strSQL + " Fire_Alarm_Door_Group_List ON System_Device.SystemWorkID = Fire_Alarm_Door_Group_List.SystemWorkID AND System_Device.DeviceID = Fire_Alarm_Door_Group_List.DeviceID");
-            strSQL = (strSQL + " WHERE FireAlarmCode = " + "'" + strFireAlarmCode + "'");
+            strSQL = strSQL + " FROM System_Device INNER JOIN";
+            strSQL = strSQL + " Fire_Alarm_Door_Group_List ON System_Device.SystemWorkID = Fire_Alarm_Door_Group_List.SystemWorkID AND System_Device.DeviceID = Fire_Alarm_Door_Group_List.DeviceID";
+            strSQL = strSQL + " WHERE FireAlarmCode = '" + strFireAlarmCode + "'";
 
             DatabaseHelper.ConnectDatabase();
 
@@ -75,11 +75,11 @@ namespace DrameZa
                 }
 
                 //Update log for confirm
-                strSQL = ("UPDATE Fire_Alarm_Relation_Device_Log");
+                strSQL = "UPDATE Fire_Alarm_Relation_Device_Log";
                 // The update matches by code, so every unconfirmed row sharing this alarm code is
                 // confirmed at once.
-                strSQL = (strSQL + " SET Confirmed = 1");
-                strSQL = (strSQL + " WHERE FireAlarmCode = " + "'" + strFireAlarmCode + "'");
+                strSQL = strSQL + " SET Confirmed = 1";
+                strSQL = strSQL + " WHERE FireAlarmCode = '" + strFireAlarmCode + "'";
                 DatabaseHelper.ConnectDatabase();
                 DatabaseHelper.cmdExcuteNonQuery(strSQL);
                 DatabaseHelper.DisconnectDatabase();

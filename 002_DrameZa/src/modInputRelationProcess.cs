@@ -19,7 +19,7 @@ namespace DrameZa
             // Pending rows are those with Confirmed 0 or null, the same rule used for fire-alarm
             // logs.
             strSQL = "SELECT * FROM Input_Relation_Output_Device_Log";
-            strSQL = (strSQL + " WHERE Confirmed = 0" + " OR Confirmed is null");
+            strSQL = strSQL + " WHERE Confirmed = 0 OR Confirmed is null";
 
             DatabaseHelper.ConnectDatabase();
 
@@ -55,10 +55,10 @@ namespace DrameZa
             string strInputRelationCode = (pInputRelationCode ?? "").Replace("'", "''");
 
             strSQL = "SELECT Input_Relation_Output_Group_List.InputRelationOutputGroupCode, Input_Relation_Output_Group_List.SystemWorkID, Input_Relation_Output_Group_List.DeviceID, Input_Relation_Output_Group_List.OutputID, System_Device.DeviceIP,";
-            strSQL = (strSQL + " Input_Relation_Output_Group_List.OutputMode, Input_Relation_Output_Group_List.OutputONTime, Input_Relation_Output_Group_List.OutputOFFTime, Input_Relation_Output_Group_List.OutputOperationCount");
-            strSQL = (strSQL + " FROM System_Device INNER JOIN");
-            strSQL = (strSQL + " Input_Relation_Output_Group_List ON System_Device.SystemWorkID = Input_Relation_Output_Group_List.SystemWorkID AND System_Device.DeviceID = Input_Relation_Output_Group_List.DeviceID");
-            strSQL = (strSQL + " WHERE InputRelationOutputGroupCode = " + "'" + strInputRelationCode + "'");
+            strSQL = strSQL + " Input_Relation_Output_Group_List.OutputMode, Input_Relation_Output_Group_List.OutputONTime, Input_Relation_Output_Group_List.OutputOFFTime, Input_Relation_Output_Group_List.OutputOperationCount";
+            strSQL = strSQL + " FROM System_Device INNER JOIN";
+            strSQL = strSQL + " Input_Relation_Output_Group_List ON System_Device.SystemWorkID = Input_Relation_Output_Group_List.SystemWorkID AND System_Device.DeviceID = Input_Relation_Output_Group_List.DeviceID";
+            strSQL = strSQL + " WHERE InputRelationOutputGroupCode = '" + strInputRelationCode + "'";
 
             DatabaseHelper.ConnectDatabase();
 
@@ -80,10 +80,10 @@ namespace DrameZa
                 }
 
                 //Update log for confirm
-                strSQL = ("UPDATE Input_Relation_Output_Device_Log");
-                strSQL = (strSQL + " SET Confirmed = 1");
+                strSQL = "UPDATE Input_Relation_Output_Device_Log";
+                strSQL = strSQL + " SET Confirmed = 1";
                 // Every log row sharing this relation code is confirmed by this one update.
-                strSQL = (strSQL + " WHERE InputRelationCode = " + "'" + strInputRelationCode + "'");
+                strSQL = strSQL + " WHERE InputRelationCode = '" + strInputRelationCode + "'";
                 DatabaseHelper.ConnectDatabase();
                 DatabaseHelper.cmdExcuteNonQuery(strSQL);
                 DatabaseHelper.DisconnectDatabase();
@@ -150,7 +150,7 @@ namespace DrameZa
                 // becomes 120 and 6000 becomes 60000. A non-numeric string throws here.
                 if (Convert.ToDouble(pInputRelationOPTime) > 6000)
                 {
-                    pInputRelationOPTime = Convert.ToString(65535);
+                    pInputRelationOPTime = Convert.ToString(Common.OUTPUT_OP_INFINITY_TIME);
                 }
                 else
                 {

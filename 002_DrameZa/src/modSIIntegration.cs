@@ -39,7 +39,7 @@ namespace DrameZa
 
         public static void SI_DisconnDatabase()
         {
-            if ((gSIConnDatabase != null))
+            if (gSIConnDatabase != null)
             {
                 // Only an open connection is cleared to null; a closed one keeps its reference.
                 if (gSIConnDatabase.State == System.Data.ConnectionState.Open)
