@@ -330,9 +330,9 @@ Module ManageUpgradedDatabase
                 Catch
                 End Try
 
-                ' UserApplication and UserApplicationName both get the loop index as text. 0
-                ' through 10 gives eleven rows.
-                For intIndex As Integer = 0 To 10
+                ' UserApplication and UserApplicationName both get the application index as text,
+                ' one row for each application from APP_WIZARD to APP_MEAL_REPORT.
+                For intIndex As Integer = APP_WIZARD To APP_MEAL_REPORT
                     strQuery = "INSERT INTO Security_User_Detail"
                     strQuery = strQuery & " (UserID, UserApplication, UserApplicationName, LastUpdateDateTime, LastUpdateLoginID, LastUpdateIP)"
                     strQuery = strQuery & " VALUES("
