@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Job 5, the Basic Information screen, used through its own type list, buttons and grid on a new
+''' The Basic Information screen, used through its own type list, buttons and grid on a new
 ''' upgraded database: New/Save adds, a clicked row renamed and saved carries the new name into the
 ''' rows that use it, Delete (answered Yes) clears or replaces it there, and bad names are refused.
 ''' </summary>

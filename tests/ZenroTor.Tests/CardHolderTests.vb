@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 9: the card-holder packets queued in Comm_Send_Packet_Cardholder, on a new upgraded database
+''' The card-holder packets queued in Comm_Send_Packet_Cardholder, on a new upgraded database
 ''' with enabled controllers 2 and 3 and a disabled controller 4.
 ''' </summary>
 Public Class CardHolderTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 6, the fingerprint Communication Status screen, opened for a sender with rows in
+''' The fingerprint Communication Status screen, opened for a sender with rows in
 ''' Comm_Send_Packet_Fingerprint_UC on a new upgraded database and left to its own refresh timer
 ''' (made faster here), buttons and closing.
 ''' </summary>

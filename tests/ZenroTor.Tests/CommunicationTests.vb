@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 11 and 12: the queue tables the communication servers work off, and the servers themselves
+''' The queue tables the communication servers work off, and the servers themselves
 ''' (the stand-ins in bin/), started and stopped as the product does, each on a new upgraded
 ''' database. A test that starts servers stops them again, also when it fails.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 7 and 8: the default rows of a new controller and its expansion boards, and the event
+''' The default rows of a new controller and its expansion boards, and the event
 ''' output links and times, each on a new upgraded database.
 ''' </summary>
 Public Class DeviceTests
